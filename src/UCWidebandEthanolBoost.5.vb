@@ -139,9 +139,9 @@ Partial Public Class UCWidebandEthanolBoost
             End If
         ElseIf m_PressureMode = ePressureMode.inHgPSIg Or m_PressureMode = ePressureMode.VACinHg Then
             If m_AFRMode = eAFRMode.AFR Then
-                TCAFRPoints.Add(Data.Pressure_INHG(m_MAXCHARTPOINTS), Data.AFR(m_MAXCHARTPOINTS))
+                TCAFRPoints.Add(Data.Pressure_PSIgInHg(m_MAXCHARTPOINTS), Data.AFR(m_MAXCHARTPOINTS))
             ElseIf m_AFRMode = eAFRMode.Lambda Then
-                TCAFRPoints.Add(Data.Pressure_INHG(m_MAXCHARTPOINTS), Data.Lambda(m_MAXCHARTPOINTS))
+                TCAFRPoints.Add(Data.Pressure_PSIgInHg(m_MAXCHARTPOINTS), Data.Lambda(m_MAXCHARTPOINTS))
             End If
         End If
     End Sub

@@ -361,22 +361,22 @@ Partial Public Class UCWidebandEthanolBoost
         OptionsForm = Nothing
 
     End Sub
-    Private Sub ClearLoggedData() Implements IUCDevice.ClearLoggedData
+    Private Sub PiClearLoggedData() Implements IUCDevice.ClearLoggedData
         ' Only the request is queued here. The graph is cleared when ClearLogACK arrives.
         m_CommsManager.QueueTxMessage(SDTxMessages.eTxMessageID.ClearLogRequest)
     End Sub
-    Private Sub DownloadConfiguration() Implements IUCDevice.DownloadConfiguration
+    Private Sub PiDownloadConfiguration() Implements IUCDevice.DownloadConfiguration
         Console.WriteLine(DateTime.Now.ToShortTimeString + " Device Config Requested.")
         m_CommsManager.QueueTxMessage(SDTxMessages.eTxMessageID.DeviceConfigurationDataRequest)
     End Sub
 
-    Private Sub UploadConfiguration() Implements IUCDevice.UploadConfiguration
+    Private Sub PiUploadConfiguration() Implements IUCDevice.UploadConfiguration
         ' sends a DeviceConfigurationData message.
 
         m_CommsManager.QueueTxMessage(SDTxMessages.eTxMessageID.DeviceConfigurationData)
 
     End Sub
-    Private Sub DownloadData() Implements IUCDevice.DownloadData
+    Private Sub PiDownloadData() Implements IUCDevice.DownloadData
         m_CommsManager.QueueTxMessage(SDTxMessages.eTxMessageID.LoggedDataRequest)
     End Sub
     Private Sub UploadData() Implements IUCDevice.UploadData
@@ -593,7 +593,7 @@ Partial Public Class UCWidebandEthanolBoost
 
     End Sub
 
-    Private Sub SaveLoggedData() Implements IUCDevice.SaveLoggedData
+    Private Sub PiSaveLogFile() Implements IUCDevice.SaveLoggedData
         ' this sub opens the file dialogue and handles saving the data to disk
 
         Dim SaveFileDialog1 As SaveFileDialog = New SaveFileDialog

@@ -21,8 +21,6 @@ Partial Public Class UCWidebandEthanolBoost
 
     Implements IUCDevice
 
-    Const m_LEDBarGraphMinOffset As Single = 0.19999999F
-
 #Region " LED Bar Graph Check Limit "
 
     ''' <summary>

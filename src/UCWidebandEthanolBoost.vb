@@ -173,13 +173,6 @@ Partial Public Class UCWidebandEthanolBoost
     ''' Typed Byte, so it can only hold values from 0 to 255.
     ''' </summary>
     Private m_barGraphChanged As Byte
-    Private Const m_LEDBarGraphMaxOffset As Single = 0.8
-    ''' <summary>
-    ''' Declared as Single, so the literal is stored as the nearest Single, just below the Single
-    ''' nearest 0.2. Added to m_LEDBarGraphMaxOffset it gives slightly less than 1.0, not exactly
-    ''' 1.0.
-    ''' </summary>
-    Private Const m_LEDBarGraphMinOffset As Single = 0.19999999
 
 #End Region
 
