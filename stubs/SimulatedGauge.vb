@@ -173,16 +173,22 @@ Namespace GALRILOR.USB.Wideband
                     Case SDTxMessages.eTxMessageID.AlarmTestRequest
                         Trigger(ALARM_TEST, 0, 0, 0)
                     Case SDTxMessages.eTxMessageID.ResetToFactoryRequest
-                        m_Device = DefaultDevice()
+                        ' The firmware version is kept; the gauge restarts with the defaults.
+                        Dim Defaults = DefaultDevice()
+                        Defaults("MajorVersion") = m_Device("MajorVersion") : Defaults("MinorVersion") = m_Device("MinorVersion")
+                        m_Device = Defaults
                         m_Gauge = DefaultGauge()
                         m_Log.Clear()
                         m_LoggingStarted = True
                         Save()
+                        Restart = True
                     Case SDTxMessages.eTxMessageID.ResetDeviceRequest
                         Restart = True
                     Case SDTxMessages.eTxMessageID.EnterBootloaderRequest
                         Answer(SDRxMessages.eRxMessageID.EnterBootloaderACK, New Dictionary(Of String, Single()))
                 End Select
+                ' A restarting gauge takes no more messages.
+                If Restart Then m_Open = False
             End SyncLock
             For Each Item In Answers
                 RaiseEvent Received(Item.Key, Item.Value)
