@@ -891,6 +891,8 @@ Partial Class UCWidebandEthanolBoost
         'tabSDColorPicker
         '
         Me.tabSDColorPicker.Controls.Add(Me.grpGaugeConfig)
+        Me.tabSDColorPicker.Controls.Add(Me.grpIntensityPicker)
+        Me.tabSDColorPicker.Padding = New System.Windows.Forms.Padding(0, 0, 331, 0)
         Me.tabSDColorPicker.Location = New System.Drawing.Point(0, 21)
         Me.tabSDColorPicker.Name = "tabSDColorPicker"
         Me.tabSDColorPicker.Size = New System.Drawing.Size(1000, 679)
@@ -899,7 +901,6 @@ Partial Class UCWidebandEthanolBoost
         '
         'grpGaugeConfig
         '
-        Me.grpGaugeConfig.Controls.Add(Me.grpIntensityPicker)
         Me.grpGaugeConfig.Controls.Add(Me.grpLEDView)
         Me.grpGaugeConfig.Controls.Add(Me.grpLEDColor)
         Me.grpGaugeConfig.Controls.Add(Me.grpDimmer)
@@ -1333,13 +1334,13 @@ Partial Class UCWidebandEthanolBoost
         Me.grpIntensityPicker.Controls.Add(Me.sliderRed)
         Me.grpIntensityPicker.Controls.Add(Me.gaugeWhite)
         Me.grpIntensityPicker.Controls.Add(Me.gaugeBlack)
-        Me.grpIntensityPicker.Location = New System.Drawing.Point(5, 5)
+        Me.grpIntensityPicker.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.grpIntensityPicker.Location = New System.Drawing.Point(669, 5)
         Me.grpIntensityPicker.Name = "grpIntensityPicker"
         Me.grpIntensityPicker.Size = New System.Drawing.Size(326, 560)
         Me.grpIntensityPicker.TabIndex = 5
         Me.grpIntensityPicker.TabStop = False
         Me.grpIntensityPicker.Text = "Gauge Colour"
-        Me.grpIntensityPicker.Visible = False
         '
         'gaugeBlack
         '

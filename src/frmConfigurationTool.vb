@@ -39,7 +39,7 @@ Public Class frmConfigurationTool
         Me.Controls.Add(Me.pnlDevice)
         Me.Controls.Add(Me.mnuMain)
         Me.MainMenuStrip = Me.mnuMain
-        Me.ClientSize = New Size(1100, 760)
+        Me.ClientSize = New Size(1270, 760)
         Me.Text = "ConfigurationTool - Wideband Ethanol Boost"
         Me.ResumeLayout(False)
         Me.PerformLayout()
