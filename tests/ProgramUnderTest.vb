@@ -93,7 +93,13 @@ Public NotInheritable Class ProgramUnderTest
         End While
     End Sub
 
+    ''' <summary>
+    ''' Lets the gauge go first and gives answers still on their way time to reach the page, so
+    ''' none of them arrives at a closed window.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub() Window.m_CommsManager.Close())
+        Thread.Sleep(300)
         OnUi(Sub() Window.Close())
     End Sub
 
