@@ -462,6 +462,7 @@ Partial Public Class UCWidebandEthanolBoost
 
             If m_eCurrentDragPointSeries = eCurrentDragPointSeries.Upper Then
                 'Upper Limit Line
+                TCDragPointUpper.Series(m_PointIndex).Y = newY
                 m_DragPointXValue = TCDragPointUpper.Series.CalcXPos(m_PointIndex)
                 m_DragPointYValue = TCDragPointUpper.Series.CalcYPos(m_PointIndex)
 
@@ -471,10 +472,9 @@ Partial Public Class UCWidebandEthanolBoost
                 ElseIf m_AFRMode = eAFRMode.Lambda Then
                     m_strDragPointText = "Upper Lambda Limit: " & strDragPointValue
                 End If
-
-                TCDragPointUpper.Series(m_PointIndex).Y = newY
             ElseIf m_eCurrentDragPointSeries = eCurrentDragPointSeries.Lower Then
                 'Lower Limit Line
+                TCDragPointLower.Series(m_PointIndex).Y = newY
                 m_DragPointXValue = TCDragPointLower.Series.CalcXPos(m_PointIndex)
                 m_DragPointYValue = TCDragPointLower.Series.CalcYPos(m_PointIndex)
 
@@ -485,8 +485,6 @@ Partial Public Class UCWidebandEthanolBoost
                 ElseIf m_AFRMode = eAFRMode.Lambda Then
                     m_strDragPointText = "Lower Lambda Limit: " & strDragPointValue
                 End If
-
-                TCDragPointLower.Series(m_PointIndex).Y = newY
             End If
             'Set text location
             ptTextLocation = New Point(CInt(m_DragPointXValue), CInt(m_DragPointYValue))
