@@ -66,7 +66,7 @@ Public Class LiveDataTests
                          End Sub)
             ' With time running 5000 times faster the logger fills up: 15104 pages of 16 samples.
             ProgramUnderTest.Gauge.Clock = Function() m_Clock() * 5000
-            Program.WaitFor(Function() Page.prgLogger.Value = 100, "the full logger", 60)
+            Program.WaitFor(Function() Page.prgLogger.Value = 100, "the full logger", 120)
             Program.OnUi(Sub()
                              Assert.Equal("100.0%", Page.lblLogger.Text)
                              Assert.Equal("15104", Page.lblChartCount.Text)

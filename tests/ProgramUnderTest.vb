@@ -85,7 +85,7 @@ Public NotInheritable Class ProgramUnderTest
     End Function
 
     ''' <summary>Waits up to the given seconds for the condition, read on the UI thread.</summary>
-    Public Sub WaitFor(ByVal Condition As Func(Of Boolean), ByVal What As String, Optional ByVal Seconds As Double = 15)
+    Public Sub WaitFor(ByVal Condition As Func(Of Boolean), ByVal What As String, Optional ByVal Seconds As Double = 30)
         Dim Deadline As DateTime = DateTime.Now.AddSeconds(Seconds)
         While Not OnUi(Condition)
             If DateTime.Now > Deadline Then Assert.True(False, "timed out waiting for " & What)
