@@ -56,11 +56,7 @@ Public Class LimitLineTests
 
     ''' <summary>Waits for a line of the gauge's eeprom.txt (rewritten on every save) to start so.</summary>
     Private Shared Sub Saved(ByVal Program As ProgramUnderTest, ByVal Start As String)
-        Program.WaitFor(Function()
-                            Using Reader As New IO.StreamReader(New IO.FileStream(IO.Path.Combine(ProgramUnderTest.Gauge.Folder, "eeprom.txt"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-                                Return (Reader.ReadToEnd.Replace(vbLf, " " & vbLf)).Contains("D." & Start & " ")
-                            End Using
-                        End Function, Start & " in the gauge")
+        Program.WaitFor(Function() ProgramUnderTest.GaugeMemory.Any(Function(Line) (Line & " ").StartsWith("D." & Start & " ")), Start & " in the gauge")
     End Sub
 
     <Fact>

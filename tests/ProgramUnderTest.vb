@@ -51,6 +51,13 @@ Public NotInheritable Class ProgramUnderTest
         Gauge.PlugIn()
     End Sub
 
+    ''' <summary>The lines of the gauge's memory, read without locking it against the gauge's own writes.</summary>
+    Public Shared Function GaugeMemory() As String()
+        Using Reader As New IO.StreamReader(New IO.FileStream(IO.Path.Combine(Gauge.Folder, "eeprom.txt"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+            Return Reader.ReadToEnd.Split(ControlChars.Lf)
+        End Using
+    End Function
+
     Public ReadOnly Property Page() As UCWidebandEthanolBoost
         Get
             Return Window.ucDevice
