@@ -396,6 +396,8 @@ Partial Public Class UCWidebandEthanolBoost
         Dim UpperLimitValue As Single
 
         Try
+            ' No save tick may copy the controls while they are being loaded.
+            tmrConfigurationSave.Enabled = False
 
             ' This flag is set before any value is loaded, so it stays True even if loading fails
             ' part way.

@@ -27,11 +27,18 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub FirmwareOlderThan2Point2GetsTheWarning()
-        ProgramUnderTest.SetGaugeMemory("D.MajorVersion 2", "D.MinorVersion 1")
+    Public Sub FirmwareOlderThan2Point2GetsTheWarningAndTheSaveTimerWaitsForTheLoad()
+        ProgramUnderTest.SetGaugeMemory("D.MajorVersion 2", "D.MinorVersion 1", "D.GuardTime 350", "D.AlarmResetTime 8")
         Using Program As New ProgramUnderTest
+            ' The warning stays open past a save tick before it is answered.
+            Program.WaitFor(Function() Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType.Name = "MessageBoxForm"), "the warning")
+            Threading.Thread.Sleep(2500)
             Assert.Contains("firmware version v2.2 or later", Program.AnswerMessageBox(DialogResult.OK))
-            Program.WaitFor(Function() Program.Page.nudGuardTime.Value = 500, "the rest of the configuration")
+            Program.WaitFor(Function() Program.Page.nudGuardTime.Value = 350, "the rest of the configuration")
+            Assert.Equal(8D, Program.OnUi(Function() Program.Page.nudAlarmResetTime.Value))
+            Threading.Thread.Sleep(1500)
+            Assert.Contains("D.GuardTime 350", ProgramUnderTest.GaugeMemory)
+            Assert.Contains("D.AlarmResetTime 8", ProgramUnderTest.GaugeMemory)
         End Using
     End Sub
 
