@@ -652,7 +652,7 @@ Partial Public Class UCWidebandEthanolBoost
         ' Saving here stores the faceplate choice in the application settings right away, without
         ' writing it to the gauge.
         My.Settings.Save()
-
+        PiSetupGauges(500)
 
     End Sub
     Private Sub radioDimmer_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)

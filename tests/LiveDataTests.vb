@@ -101,13 +101,19 @@ Public Class LiveDataTests
             Program.OnUi(Sub()
                              Assert.Equal(13.23, Page.gaugeAFR.Gauges(0).Scales(0).Value, 2)
                              Page.radioFaceplateColor.EditValue = "BLACK"
+                             Assert.Equal(Color.White, Page.gaugeAFR.BackColor)
+                             Assert.Equal(Color.White, Page.gaugePressure.BackColor)
                          End Sub)
         End Using
         ConfigurationTool.My.MySettings.Default.Reload()
         Assert.Equal("BLACK", ConfigurationTool.My.MySettings.Default.FacePlateColor)
         Using Program As New ProgramUnderTest
-            Program.OnUi(Sub() Assert.Equal(Color.White, Program.Page.gaugeAFR.BackColor))
-            Program.OnUi(Sub() Program.Page.radioFaceplateColor.EditValue = "WHITE")
+            Program.OnUi(Sub()
+                             Assert.Equal(Color.White, Program.Page.gaugeAFR.BackColor)
+                             Program.Page.radioFaceplateColor.EditValue = "WHITE"
+                             Assert.Equal(Color.Black, Program.Page.gaugeAFR.BackColor)
+                             Assert.Equal(Color.Black, Program.Page.gaugePressure.BackColor)
+                         End Sub)
         End Using
     End Sub
 
