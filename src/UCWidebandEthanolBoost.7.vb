@@ -48,9 +48,9 @@ Partial Public Class UCWidebandEthanolBoost
         Dim BarGraphPostRedMax As Byte
 
         Try
-            ' The flag is set before the controls are filled. This lets PiSetGaugeConfiguration
-            ' write to the gauge data even if loading stops in the Catch below.
-            m_GaugeDataInitialized = True
+            ' The flag is cleared while the controls are filled and set only once all of them are
+            ' loaded, so PiSetGaugeConfiguration never writes half-loaded controls to the gauge data.
+            m_GaugeDataInitialized = False
             ' Read the layout data
             PiSetGaugeColor()
 
@@ -305,11 +305,12 @@ Partial Public Class UCWidebandEthanolBoost
             End If
 
             ' Enable monitoring of the controls.
+            m_GaugeDataInitialized = True
             tmrConfigurationSave.Enabled = True
 
         Catch ex As Exception
-            ' Any exception ends loading here. The remaining range sliders, LED views and the save
-            ' timer further down the Try are then not set, and the timer stays disabled.
+            ' Any exception ends loading here. The remaining range sliders, LED views, the flag and
+            ' the save timer further down the Try are then not set, and the timer stays disabled.
             MsgBox(ex.Message)
         End Try
     End Sub
