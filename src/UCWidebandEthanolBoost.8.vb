@@ -57,7 +57,7 @@ Partial Public Class UCWidebandEthanolBoost
         End If
 
         ' A ranged red that overlaps is trimmed to end one below the neighbour. For example, red
-        ' 5..9 against orange 8..12 becomes red 5..7.
+        ' 5..9 against orange 8..12 becomes red 5..7, and red 9..11 inside it becomes 7..7.
         If (rngTrackBarPre.Value.Maximum >= nextrngTrackBar.Value.Minimum) And (cbPreRedLED.Checked) Then
 
             ' A single-value red above 20 jumps to one below the neighbour's minimum, so red 25
@@ -76,11 +76,11 @@ Partial Public Class UCWidebandEthanolBoost
                         ' with a handler redraw their arc and labels.
                         nextrngTrackBar.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum + 1, rngTrackBarPre.Value.Maximum + 1)
                     Else
-                        nextrngTrackBar.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum + 1, nextrngTrackBar.Value.Maximum)
+                        nextrngTrackBar.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum + 1, Math.Max(nextrngTrackBar.Value.Maximum, rngTrackBarPre.Value.Maximum + 1))
                     End If
                 End If
             Else
-                rngTrackBarPre.EditValue = New TrackBarRange(rngTrackBarPre.Value.Minimum, nextrngTrackBar.Value.Minimum - 1)
+                rngTrackBarPre.EditValue = New TrackBarRange(Math.Min(rngTrackBarPre.Value.Minimum, nextrngTrackBar.Value.Minimum - 1), nextrngTrackBar.Value.Minimum - 1)
             End If
 
         End If
@@ -242,7 +242,7 @@ Partial Public Class UCWidebandEthanolBoost
                     If nextrngTrackBarPre.Value.Maximum = nextrngTrackBarPre.Value.Minimum Then
                         nextrngTrackBarPre.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum - 1, rngTrackBarPre.Value.Maximum - 1)
                     Else
-                        nextrngTrackBarPre.EditValue = New TrackBarRange(nextrngTrackBarPre.Value.Minimum, rngTrackBarPre.Value.Minimum - 1)
+                        nextrngTrackBarPre.EditValue = New TrackBarRange(Math.Min(nextrngTrackBarPre.Value.Minimum, rngTrackBarPre.Value.Minimum - 1), rngTrackBarPre.Value.Minimum - 1)
                     End If
                 Else
                     If rngTrackBarPre.Value.Maximum = rngTrackBarPre.Value.Minimum Then
@@ -254,7 +254,7 @@ Partial Public Class UCWidebandEthanolBoost
             Else
                 ' A ranged orange starts one above red. For example, red 3..6 against orange 5..9
                 ' gives orange 7..9.
-                rngTrackBarPre.EditValue = New TrackBarRange(nextrngTrackBarPre.Value.Maximum + 1, rngTrackBarPre.Value.Maximum)
+                rngTrackBarPre.EditValue = New TrackBarRange(nextrngTrackBarPre.Value.Maximum + 1, Math.Max(rngTrackBarPre.Value.Maximum, nextrngTrackBarPre.Value.Maximum + 1))
             End If
 
         End If
@@ -274,11 +274,11 @@ Partial Public Class UCWidebandEthanolBoost
                     If rngTrackBarGrn.Value.Maximum = rngTrackBarGrn.Value.Minimum Then
                         rngTrackBarGrn.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum + 1, rngTrackBarPre.Value.Maximum + 1)
                     Else
-                        rngTrackBarGrn.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum + 1, rngTrackBarGrn.Value.Maximum)
+                        rngTrackBarGrn.EditValue = New TrackBarRange(rngTrackBarPre.Value.Maximum + 1, Math.Max(rngTrackBarGrn.Value.Maximum, rngTrackBarPre.Value.Maximum + 1))
                     End If
                 End If
             Else
-                rngTrackBarPre.EditValue = New TrackBarRange(rngTrackBarPre.Value.Minimum, rngTrackBarGrn.Value.Minimum - 1)
+                rngTrackBarPre.EditValue = New TrackBarRange(Math.Min(rngTrackBarPre.Value.Minimum, rngTrackBarGrn.Value.Minimum - 1), rngTrackBarGrn.Value.Minimum - 1)
             End If
 
         End If
@@ -428,10 +428,10 @@ Partial Public Class UCWidebandEthanolBoost
                 If nextrngTrackBarPre.Value.Maximum = nextrngTrackBarPre.Value.Minimum Then
                     nextrngTrackBarPre.EditValue = New TrackBarRange(rngTrackBarGrn.Value.Maximum - 1, rngTrackBarGrn.Value.Maximum - 1)
                 Else
-                    nextrngTrackBarPre.EditValue = New TrackBarRange(nextrngTrackBarPre.Value.Minimum, rngTrackBarGrn.Value.Minimum - 1)
+                    nextrngTrackBarPre.EditValue = New TrackBarRange(Math.Min(nextrngTrackBarPre.Value.Minimum, rngTrackBarGrn.Value.Minimum - 1), rngTrackBarGrn.Value.Minimum - 1)
                 End If
             Else
-                rngTrackBarGrn.EditValue = New TrackBarRange(nextrngTrackBarPre.Value.Maximum + 1, rngTrackBarGrn.Value.Maximum)
+                rngTrackBarGrn.EditValue = New TrackBarRange(nextrngTrackBarPre.Value.Maximum + 1, Math.Max(rngTrackBarGrn.Value.Maximum, nextrngTrackBarPre.Value.Maximum + 1))
             End If
 
         End If
@@ -445,10 +445,10 @@ Partial Public Class UCWidebandEthanolBoost
                 If nextrngTrackBarPost.Value.Maximum = nextrngTrackBarPost.Value.Minimum Then
                     nextrngTrackBarPost.EditValue = New TrackBarRange(rngTrackBarGrn.Value.Maximum + 1, rngTrackBarGrn.Value.Maximum + 1)
                 Else
-                    nextrngTrackBarPost.EditValue = New TrackBarRange(rngTrackBarGrn.Value.Maximum + 1, nextrngTrackBarPost.Value.Maximum)
+                    nextrngTrackBarPost.EditValue = New TrackBarRange(rngTrackBarGrn.Value.Maximum + 1, Math.Max(nextrngTrackBarPost.Value.Maximum, rngTrackBarGrn.Value.Maximum + 1))
                 End If
             Else
-                rngTrackBarGrn.EditValue = New TrackBarRange(rngTrackBarGrn.Value.Minimum, nextrngTrackBarPost.Value.Minimum - 1)
+                rngTrackBarGrn.EditValue = New TrackBarRange(Math.Min(rngTrackBarGrn.Value.Minimum, nextrngTrackBarPost.Value.Minimum - 1), nextrngTrackBarPost.Value.Minimum - 1)
             End If
 
         End If

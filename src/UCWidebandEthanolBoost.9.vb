@@ -125,7 +125,7 @@ Partial Public Class UCWidebandEthanolBoost
                     If rangeControlOrg.Value.Maximum = rangeControlOrg.Value.Minimum Then
                         rangeControlOrg.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum - 1, rangeControlAdj.Value.Maximum - 1)
                     Else
-                        rangeControlOrg.EditValue = New TrackBarRange(rangeControlOrg.Value.Minimum, rangeControlAdj.Value.Minimum - 1)
+                        rangeControlOrg.EditValue = New TrackBarRange(Math.Min(rangeControlOrg.Value.Minimum, rangeControlAdj.Value.Minimum - 1), rangeControlAdj.Value.Minimum - 1)
                     End If
                 Else
                     If rangeControlAdj.Value.Maximum = rangeControlAdj.Value.Minimum Then
@@ -135,7 +135,7 @@ Partial Public Class UCWidebandEthanolBoost
                     End If
                 End If
             Else
-                rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, rangeControlAdj.Value.Maximum)
+                rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, Math.Max(rangeControlAdj.Value.Maximum, rangeControlOrg.Value.Maximum + 1))
             End If
         End If
 
@@ -154,11 +154,11 @@ Partial Public Class UCWidebandEthanolBoost
                     If rangeControlRed.Value.Maximum = rangeControlRed.Value.Minimum Then
                         rangeControlRed.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum + 1, rangeControlAdj.Value.Maximum + 1)
                     Else
-                        rangeControlRed.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum + 1, rangeControlRed.Value.Maximum)
+                        rangeControlRed.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum + 1, Math.Max(rangeControlRed.Value.Maximum, rangeControlAdj.Value.Maximum + 1))
                     End If
                 End If
             Else
-                rangeControlAdj.EditValue = New TrackBarRange(rangeControlAdj.Value.Minimum, rangeControlRed.Value.Minimum - 1)
+                rangeControlAdj.EditValue = New TrackBarRange(Math.Min(rangeControlAdj.Value.Minimum, rangeControlRed.Value.Minimum - 1), rangeControlRed.Value.Minimum - 1)
             End If
         End If
     End Function
@@ -285,7 +285,7 @@ Partial Public Class UCWidebandEthanolBoost
                     If rangeControlOrg.Value.Maximum = rangeControlOrg.Value.Minimum Then
                         rangeControlOrg.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum - 1, rangeControlAdj.Value.Maximum - 1)
                     Else
-                        rangeControlOrg.EditValue = New TrackBarRange(rangeControlOrg.Value.Minimum, rangeControlAdj.Value.Minimum - 1)
+                        rangeControlOrg.EditValue = New TrackBarRange(Math.Min(rangeControlOrg.Value.Minimum, rangeControlAdj.Value.Minimum - 1), rangeControlAdj.Value.Minimum - 1)
                     End If
                 Else
                     If (rangeControlAdj.Value.Maximum = rangeControlAdj.Value.Minimum) Then
@@ -295,7 +295,7 @@ Partial Public Class UCWidebandEthanolBoost
                     End If
                 End If
             Else
-                rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, rangeControlAdj.Value.Maximum)
+                rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, Math.Max(rangeControlAdj.Value.Maximum, rangeControlOrg.Value.Maximum + 1))
             End If
         End If
     End Function
