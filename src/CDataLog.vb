@@ -264,7 +264,7 @@ Public Class CDataLog
 
         Try
             ' Each record is four UInt16 values, 8 bytes. The loop ends only when a read throws,
-            ' so a trailing partial record is dropped. Any other exception ends it with the same
+            ' so a trailing partial record is dropped. Any other exception ends it with its own
             ' message.
             While True
                 pp.Pressure = BinaryReader.ReadUInt16()
@@ -274,9 +274,12 @@ Public Class CDataLog
                 Me.Add(pp, Calibration)
             End While
 
-        Catch ex As Exception
+        Catch ex As System.IO.EndOfStreamException
             MsgBox("end of file")
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
+        BinaryReader.Close()
 
     End Sub
 

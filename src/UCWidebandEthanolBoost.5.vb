@@ -91,23 +91,23 @@ Partial Public Class UCWidebandEthanolBoost
     End Sub
 
 
-    Private Sub nudGuardTime_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub nudGuardTime_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles nudGuardTime.KeyPress
         e.Handled = True
     End Sub
 
-    Private Sub nudGuardTime_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub nudGuardTime_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudGuardTime.ValueChanged
         ' Controls(1) is the control's inner edit box. Hiding its caret matches key presses being
         ' swallowed.
         HideCaret(nudGuardTime.Controls(1).Handle)
     End Sub
 
-    Private Sub nudAlarmResetTime_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles nudGuardTime.KeyPress
+    Private Sub nudAlarmResetTime_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles nudAlarmResetTime.KeyPress
         ' Marking every key press handled blocks typed digits, so the value changes only through
         ' the spin buttons.
         e.Handled = True
     End Sub
 
-    Private Sub nudAlarmResetTime_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudGuardTime.ValueChanged
+    Private Sub nudAlarmResetTime_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nudAlarmResetTime.ValueChanged
         HideCaret(nudAlarmResetTime.Controls(1).Handle)
     End Sub
 

@@ -358,7 +358,7 @@ Partial Public Class UCWidebandEthanolBoost
 
         End If
 
-        OptionsForm = Nothing
+        OptionsForm.Dispose()
 
     End Sub
     Private Sub PiClearLoggedData() Implements IUCDevice.ClearLoggedData
@@ -649,6 +649,7 @@ Partial Public Class UCWidebandEthanolBoost
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
         End Try
+        SaveFileDialog1.Dispose()
 
     End Sub
 

@@ -82,10 +82,10 @@ Partial Public Class UCWidebandEthanolBoost
         ' Empty text falls back to the value's share of the range. For example, Value 30 on a
         ' range of 0 to 60 gives "50%".
         If String.IsNullOrEmpty(Text) Then Text = CInt((Target.Value - Target.Minimum) / (Target.Maximum - Target.Minimum) * 100).ToString & "%"
-        Using g As Drawing.Graphics = Target.CreateGraphics
+        Using g As Drawing.Graphics = Target.CreateGraphics, TextBrush As New SolidBrush(TextColor)
             ' Left text starts 5 pixels in. Centered text is shifted back by half its measured
             ' width, and both are shifted up by half the measured height.
-            g.DrawString(Text, TextFont, New SolidBrush(TextColor), New PointF(IIf(Location = ProgressBarTextLocation.Left, 5, Target.Width / 2 - g.MeasureString(Text, TextFont).Width / 2), Target.Height / 2 - g.MeasureString(Text, TextFont).Height / 2))
+            g.DrawString(Text, TextFont, TextBrush, New PointF(IIf(Location = ProgressBarTextLocation.Left, 5, Target.Width / 2 - g.MeasureString(Text, TextFont).Width / 2), Target.Height / 2 - g.MeasureString(Text, TextFont).Height / 2))
         End Using
     End Sub
 
