@@ -30,7 +30,8 @@ Public Class CDataLog
     '------------------------------------------------------------------------------------
     Private Structure m_DataPoint
         ''' <summary>
-        ''' Lambda is clamped. The limits are in lambda only when the calibration's AFRMode is 0.
+        ''' Lambda is clamped. The limits are in lambda: AFRMode 0 stores them as AFR and
+        ''' ComputeThreshold divides them by 14.7, while AFRMode 1 stores them as lambda.
         ''' </summary>
         Dim Lambda As Single
         Dim Pressure_PSIg_InHg As Single
