@@ -303,8 +303,8 @@ Public Class CDataLog
             Dim CalibrationChangedData As Byte()
             Dim LoggingStartedData As Byte()
 
-            Dim RPM1_Data As Single()
-            Dim RPM2_Data As Single()
+            Dim EthanolContentData As Single()
+            Dim FuelTempData As Single()
             Dim LambdaData As Single()
             Dim PressureData As Single()
 
@@ -340,8 +340,8 @@ Public Class CDataLog
             ReDim PressureData(X0)
             ReDim LowerLimitData(X0)
             ReDim LambdaData(X0)
-            ReDim RPM1_Data(X0)
-            ReDim RPM2_Data(X0)
+            ReDim EthanolContentData(X0)
+            ReDim FuelTempData(X0)
             ReDim UpperLimitData(X0)
 
             ReDim AlarmDelayData(X0)
@@ -375,8 +375,8 @@ Public Class CDataLog
                 LambdaData(X0) = CSng(DP.Lambda * 14.7)
                 ' RevPerMinute carries ethanol content in its low byte and fuel temperature in its
                 ' high byte. 0x1E55 gives 85 and 30.
-                RPM1_Data(X0) = CLng(DP.RevPerMinute) And 255
-                RPM2_Data(X0) = CSng((CLng(DP.RevPerMinute) And &HFF00L) / &H100)
+                EthanolContentData(X0) = CLng(DP.RevPerMinute) And 255
+                FuelTempData(X0) = CSng((CLng(DP.RevPerMinute) And &HFF00L) / &H100)
 
                 UEGOReadyData(X0) = CByte(DP.UEGO_Ready)
                 UEGOLowVoltageErrorData(X0) = CByte(DP.UEGO_LowVoltageError)
@@ -421,9 +421,9 @@ Public Class CDataLog
             Next X0
 
 
-            STFLog.Channels.Add(STFChannel.Create(Of Single)("Ethanol Content", STFLoggingRates.Hz50, "fraction:%", RPM1_Data, STFMinMaxMode.Custom, 0, 100))
+            STFLog.Channels.Add(STFChannel.Create(Of Single)("Ethanol Content", STFLoggingRates.Hz50, "fraction:%", EthanolContentData, STFMinMaxMode.Custom, 0, 100))
 
-            STFLog.Channels.Add(STFChannel.Create(Of Single)("Fuel Temp", STFLoggingRates.Hz50, "temperature:C", RPM2_Data, STFMinMaxMode.Custom, -40, 125))
+            STFLog.Channels.Add(STFChannel.Create(Of Single)("Fuel Temp", STFLoggingRates.Hz50, "temperature:C", FuelTempData, STFMinMaxMode.Custom, -40, 125))
             STFLog.Channels.Add(STFChannel.Create(Of Single)("Manifold Pressure", STFLoggingRates.Hz50, "pressure:psi", PressureData, STFMinMaxMode.Custom, -12, 30))
             STFLog.Channels.Add(STFChannel.Create(Of Single)("AFR", STFLoggingRates.Hz50, "afr:AFR Gasoline", LambdaData, STFMinMaxMode.Custom, 8, 18))
 

@@ -18,8 +18,7 @@ Partial Public Class UCWidebandEthanolBoost
         Dim LowerPressure As Double
         Dim UpperPressure As Double
         Dim MaxGauge As Integer
-        Dim DeviceConfiguration As CWidebandEthanolBoost
-        Dim BreakPointCount = localBreakPoints.Length ' Global breakpoint array.
+        Dim BreakPointCount = m_BreakPoints.Length ' Global breakpoint array.
         Dim MinAFR As Double
         Dim PointPairs(TCAFRPoints.Count - 1) As PointPair
         Dim DefaultLowerLimitAFR As Single
@@ -41,21 +40,20 @@ Partial Public Class UCWidebandEthanolBoost
         Array.Sort(m_WidebandEthanolBoost.LoggedData.PointPairs, New PointCompareAFR)
 
 
-        DeviceConfiguration = m_WidebandEthanolBoost
         ' Each breakpoint owns the pressures from halfway to its left neighbour to halfway to its
         ' right neighbour. The ends are clipped to the first and last breakpoint. With breakpoints
         ' 0, 10 and 20 the bands are 0-5, 5-15 and 15-20. A reading exactly on a midpoint falls in
         ' both bands.
         For index = 0 To BreakPointCount - 1
             If (index = 0) Then
-                LowerPressure = localBreakPoints(index)
-                UpperPressure = ((localBreakPoints(index + 1) - localBreakPoints(index)) / 2) + localBreakPoints(index)
+                LowerPressure = m_BreakPoints(index)
+                UpperPressure = ((m_BreakPoints(index + 1) - m_BreakPoints(index)) / 2) + m_BreakPoints(index)
             ElseIf (index = BreakPointCount - 1) Then
-                UpperPressure = localBreakPoints(index)
-                LowerPressure = ((localBreakPoints(index) - localBreakPoints(index - 1)) / 2) + localBreakPoints(index - 1)
+                UpperPressure = m_BreakPoints(index)
+                LowerPressure = ((m_BreakPoints(index) - m_BreakPoints(index - 1)) / 2) + m_BreakPoints(index - 1)
             Else
-                LowerPressure = ((localBreakPoints(index) - localBreakPoints(index - 1)) / 2) + localBreakPoints(index - 1)
-                UpperPressure = ((localBreakPoints(index + 1) - localBreakPoints(index)) / 2) + localBreakPoints(index)
+                LowerPressure = ((m_BreakPoints(index) - m_BreakPoints(index - 1)) / 2) + m_BreakPoints(index - 1)
+                UpperPressure = ((m_BreakPoints(index + 1) - m_BreakPoints(index)) / 2) + m_BreakPoints(index)
             End If
 
 
@@ -77,7 +75,7 @@ Partial Public Class UCWidebandEthanolBoost
                 End If
 
                 LowerLimitCap = 8.0
-                MinOffset = localLimitLineDragOffsetAFR
+                MinOffset = m_LimitLineDragOffsetAFR
                 MaxLimitCap = 18.5
             ElseIf (m_AFRMode = eAFRMode.Lambda) Then 'lambda
                 DefaultLowerLimitAFR = MinAFR - 0.06802721088435375
@@ -93,7 +91,7 @@ Partial Public Class UCWidebandEthanolBoost
                 End If
 
 
-                MinOffset = localLimitLineDragOffsetLambda
+                MinOffset = m_LimitLineDragOffsetLambda
                 LowerLimitCap = 0.544217
                 MaxLimitCap = 1.2925
             End If
@@ -103,10 +101,10 @@ Partial Public Class UCWidebandEthanolBoost
             ' loop must run in ascending index order. Index 0 has no neighbour and keeps the
             ' default.
             If MinimumData = 0 And index >= 1 Then
-                DefaultLowerLimitAFR = DeviceConfiguration.DeviceConfigurationData.LowerLimit(index - 1)
+                DefaultLowerLimitAFR = m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimit(index - 1)
             End If
             If (MaximumData = 0 And index >= 1) Then
-                UpperLimitCap = DeviceConfiguration.DeviceConfigurationData.UpperLimit(index - 1)
+                UpperLimitCap = m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimit(index - 1)
             End If
 
             ' cap the range of the default limits...
@@ -129,11 +127,11 @@ Partial Public Class UCWidebandEthanolBoost
                 UpperLimitCap = DefaultLowerLimitAFR + MinOffset
             End If
 
-            DeviceConfiguration.DeviceConfigurationData.LowerLimit(index) = DefaultLowerLimitAFR
-            DeviceConfiguration.DeviceConfigurationData.UpperLimit(index) = UpperLimitCap
+            m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimit(index) = DefaultLowerLimitAFR
+            m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimit(index) = UpperLimitCap
 
-            If DeviceConfiguration.DeviceConfigurationData.UpperLimit(index) >= MaxGauge Then
-                MaxGauge = CInt(DeviceConfiguration.DeviceConfigurationData.UpperLimit(index))
+            If m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimit(index) >= MaxGauge Then
+                MaxGauge = CInt(m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimit(index))
             End If
 
 
@@ -222,16 +220,16 @@ Partial Public Class UCWidebandEthanolBoost
 
         End If
 
-        BreakPointCount = localBreakPoints.Length
+        BreakPointCount = m_BreakPoints.Length
         Dim index As Integer
         With m_WidebandEthanolBoost
             ' Upper limits are clipped to the new axis maximum. Where that closes the gap, the
-            ' lower limit is pushed down to keep localLimitLineDragOffset between the two lines.
+            ' lower limit is pushed down to keep m_LimitLineDragOffset between the two lines.
             For index = 0 To BreakPointCount - 1
                 If .DeviceConfigurationData.UpperLimit(index) > TChart1.Axes.Left.Maximum Then .DeviceConfigurationData.UpperLimit(index) = TChart1.Axes.Left.Maximum
 
-                If (.DeviceConfigurationData.UpperLimit(index) < .DeviceConfigurationData.LowerLimit(index) + localLimitLineDragOffset) Then
-                    .DeviceConfigurationData.LowerLimit(index) = .DeviceConfigurationData.UpperLimit(index) - localLimitLineDragOffset
+                If (.DeviceConfigurationData.UpperLimit(index) < .DeviceConfigurationData.LowerLimit(index) + m_LimitLineDragOffset) Then
+                    .DeviceConfigurationData.LowerLimit(index) = .DeviceConfigurationData.UpperLimit(index) - m_LimitLineDragOffset
                 End If
 
             Next
@@ -247,36 +245,29 @@ Partial Public Class UCWidebandEthanolBoost
 
 
     Private Sub PiComputeLimitSlopes()
-        If (m_AFRMode = eAFRMode.AFR) Then
-
-        End If
-
         Dim I As Integer
-        Dim DeviceConfiguration As CWidebandEthanolBoost
 
         Dim b As Single
         Dim m As Single
-        Dim L1 As Single
-        Dim L2 As Single
-        Dim L3 As Single
+        Dim X1 As Single
+        Dim X2 As Single
+        Dim Y1 As Single
 
-        DeviceConfiguration = m_WidebandEthanolBoost
-
-        For I = 0 To DeviceConfiguration.DeviceConfigurationData.LowerLimit.GetUpperBound(0) - 1
-            L1 = localBreakPoints(I)
-            L2 = localBreakPoints(I + 1)
-            L3 = DeviceConfiguration.DeviceConfigurationData.LowerLimit(I)
-            b = DeviceConfiguration.DeviceConfigurationData.LowerLimit(I + 1)
-            m = (b - L3) / (L2 - L1)
-            b = (b - (m * L2))
-            DeviceConfiguration.DeviceConfigurationData.LowerLimitSlope(I) = m
-            DeviceConfiguration.DeviceConfigurationData.LowerLimitIntercept(I) = b
-            L3 = DeviceConfiguration.DeviceConfigurationData.UpperLimit(I)
-            b = DeviceConfiguration.DeviceConfigurationData.UpperLimit(I + 1)
-            m = (b - L3) / (L2 - L1)
-            b = (b - (m * L2))
-            DeviceConfiguration.DeviceConfigurationData.UpperLimitSlope(I) = m
-            DeviceConfiguration.DeviceConfigurationData.UpperLimitIntercept(I) = b
+        For I = 0 To m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimit.GetUpperBound(0) - 1
+            X1 = m_BreakPoints(I)
+            X2 = m_BreakPoints(I + 1)
+            Y1 = m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimit(I)
+            b = m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimit(I + 1)
+            m = (b - Y1) / (X2 - X1)
+            b = (b - (m * X2))
+            m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimitSlope(I) = m
+            m_WidebandEthanolBoost.DeviceConfigurationData.LowerLimitIntercept(I) = b
+            Y1 = m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimit(I)
+            b = m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimit(I + 1)
+            m = (b - Y1) / (X2 - X1)
+            b = (b - (m * X2))
+            m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimitSlope(I) = m
+            m_WidebandEthanolBoost.DeviceConfigurationData.UpperLimitIntercept(I) = b
         Next I
 
 
@@ -485,8 +476,6 @@ Partial Public Class UCWidebandEthanolBoost
         m_GaugeDataInitialized = False
         m_DeviceDataInitialized = False
 
-        Dim OSName As String = Environment.OSVersion.ToString
-
 
         ' stop the configuration save timer
         tmrConfigurationSave.Enabled = False
@@ -497,8 +486,8 @@ Partial Public Class UCWidebandEthanolBoost
 
     Private Sub PiStartBootloader()
         ' Check if bootload app is already running..
-        Dim Pi As String
-        Dim NewPi As String
+        Dim Version As String
+        Dim NumericVersion As String
         ' Start bootloader...
         ' make sure the HIDBOOtloader app is in the same directory...
 
@@ -507,13 +496,13 @@ Partial Public Class UCWidebandEthanolBoost
         Try
 
             If Not PiIsBootloaderAlreadyRunning() Then
-                Pi = m_CommsManager.ActiveDevice.Version
+                Version = m_CommsManager.ActiveDevice.Version
                 ' Everything except digits and dots becomes a space before CDbl, so a version like
                 ' "V3.2" reads as 3.2. The value is compared as a decimal number, so "3.10" reads
                 ' as 3.1.
-                NewPi = Regex.Replace(Pi, "[^\d.]", " ")
+                NumericVersion = Regex.Replace(Version, "[^\d.]", " ")
                 ' Versions up to 3.4 use one product ID and later versions use another.
-                If CDbl(NewPi) <= 3.4 Then
+                If CDbl(NumericVersion) <= 3.4 Then
                     Process.Start(proc, "Vid_2451&Pid_1E01 ""Wideband Ethanol Boost""") 'Start bootloader..
                 Else
                     Process.Start(proc, "Vid_2451&Pid_1E11 ""Wideband Ethanol Boost""")
@@ -707,10 +696,10 @@ Partial Public Class UCWidebandEthanolBoost
 
             Select Case (msgID)
                 Case SDRxMessages.eRxMessageID.DeviceConfigurationData
-                    Dim m_DoAddGaugePressureSeries As m_MessageReceivedDelegate
+                    Dim m_DoGetDeviceConfiguration As m_MessageReceivedDelegate
 
-                    m_DoAddGaugePressureSeries = AddressOf PiGetDeviceConfigurationValues
-                    Me.Invoke(m_DoAddGaugePressureSeries)
+                    m_DoGetDeviceConfiguration = AddressOf PiGetDeviceConfigurationValues
+                    Me.Invoke(m_DoGetDeviceConfiguration)
                     Dim m_WriteDebugMethod As m_WriteDebugDelegate = AddressOf PiWriteDebug
                     Me.Invoke(m_WriteDebugMethod, "Device Configuration Data Received", False)
 
@@ -721,11 +710,11 @@ Partial Public Class UCWidebandEthanolBoost
                     Me.Invoke(m_DoLoggedDataAdd)
 
                 Case SDRxMessages.eRxMessageID.GaugeConfigurationData
-                    Dim m_DoAddGaugePressureSeries As m_MessageReceivedDelegate
+                    Dim m_DoGetGaugeConfiguration As m_MessageReceivedDelegate
 
-                    m_DoAddGaugePressureSeries = AddressOf PiGetGaugeConfiguration
+                    m_DoGetGaugeConfiguration = AddressOf PiGetGaugeConfiguration
 
-                    Me.Invoke(m_DoAddGaugePressureSeries)
+                    Me.Invoke(m_DoGetGaugeConfiguration)
                     Dim m_WriteDebugMethod As m_WriteDebugDelegate = AddressOf PiWriteDebug
                     Me.Invoke(m_WriteDebugMethod, "Gauge Configuration Data Received", False)
 

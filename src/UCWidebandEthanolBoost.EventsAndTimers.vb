@@ -73,9 +73,9 @@ Partial Public Class UCWidebandEthanolBoost
     Private m_eCurrentDragPointSeries As eCurrentDragPointSeries = eCurrentDragPointSeries.None
     Private m_MANUALLIMITADJUSTMENT_AFR As Single = 0.2
     Private m_MANUALLIMITADJUSTMENT_LAMBDA As Single = 0.01
-    Private localLimitLineDragOffset As Single = 0.01
-    Private localLimitLineDragOffsetAFR As Single = 0.5
-    Private localLimitLineDragOffsetLambda As Single = 0.05
+    Private m_LimitLineDragOffset As Single = 0.01
+    Private m_LimitLineDragOffsetAFR As Single = 0.5
+    Private m_LimitLineDragOffsetLambda As Single = 0.05
 
     'Used for running in vista compatablity mode
     Private m_VistaFlag As Boolean = False
@@ -110,7 +110,7 @@ Partial Public Class UCWidebandEthanolBoost
     ''' Eleven pressure breakpoints, -8 to 32 in steps of 4. Their count sets how many limit entries
     ''' are reset.
     ''' </summary>
-    Private localBreakPoints() As Single = {-8.0F, -4.0F, 0.0F, 4.0F, 8.0F, 12.0F, 16.0F, 20.0F, 24.0F, 28.0F, 32.0F}
+    Private m_BreakPoints() As Single = {-8.0F, -4.0F, 0.0F, 4.0F, 8.0F, 12.0F, 16.0F, 20.0F, 24.0F, 28.0F, 32.0F}
 
 #End Region
 
@@ -277,7 +277,7 @@ Partial Public Class UCWidebandEthanolBoost
     End Sub
     Private Sub PiResetGraph()
 
-        Dim localBreakPointCount As Integer = localBreakPoints.Length
+        Dim localBreakPointCount As Integer = m_BreakPoints.Length
         Dim index As Integer
 
         ' In AFR mode the top of the Y axis is set to 18.5, and in Lambda mode to 1.2585. With no

@@ -289,7 +289,7 @@ Partial Public Class UCWidebandEthanolBoost
             If cbPreOrgLED.Checked Then
                 PreOrgLED_Enable()
             Else
-                PreorgLED_Disable()
+                PreOrgLED_Disable()
             End If
 
             If cbPostOrgLED.Checked Then
@@ -513,18 +513,18 @@ Partial Public Class UCWidebandEthanolBoost
         ' Change color on gauge and also check for presets
         PiSetGaugeColor()
     End Sub
-    Private Sub sliderNeedle_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sliderIntensity.ValueChanged
+    Private Sub sliderIntensity_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles sliderIntensity.ValueChanged
         ' Intensity does not affect the preview colour but takes part in preset matching, so
         ' changing it can select or deselect a preset.
         sliderIntensity.Text = "LED Display: " & sliderIntensity.Value.ToString
         ' Change color on gauge and also check for presets
         PiSetGaugeColor()
     End Sub
-    Private Sub RadioGroup1_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioGroup1.SelectedIndexChanged
+    Private Sub RadioGroup1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioGroup1.SelectedIndexChanged
         ' Set one of the preset colors.  Called from GUI
         Dim radio As DevExpress.XtraEditors.Repository.RepositoryItemRadioGroup
         Dim index As Integer
-        Dim tempString As String
+        Dim presetName As String
 
         index = RadioGroup1.SelectedIndex
 
@@ -535,20 +535,20 @@ Partial Public Class UCWidebandEthanolBoost
         If (RadioGroup1.SelectedIndex >= 0) Then
             ' The item Value string is the preset key, so it must match one of the names tested
             ' below. Any other value does nothing.
-            tempString = CType(radio.Items(CType(RadioGroup1.SelectedIndex, Integer)).Value, String)
-            If (tempString = "RED") Then
+            presetName = CType(radio.Items(CType(RadioGroup1.SelectedIndex, Integer)).Value, String)
+            If (presetName = "RED") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_RED)
-            ElseIf (tempString = "CIVICWHITE") Then
+            ElseIf (presetName = "CIVICWHITE") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_CIVICWHITE)
-            ElseIf (tempString = "DODGEWHITE") Then
+            ElseIf (presetName = "DODGEWHITE") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_DODGEWHITE)
-            ElseIf (tempString = "GMTEAL") Then
+            ElseIf (presetName = "GMTEAL") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_GMTEAL)
-            ElseIf (tempString = "FORDGREEN") Then
+            ElseIf (presetName = "FORDGREEN") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_FORDGREEN)
-            ElseIf (tempString = "BLUE") Then
+            ElseIf (presetName = "BLUE") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_BLUE)
-            ElseIf (tempString = "ORANGE") Then
+            ElseIf (presetName = "ORANGE") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_ORANGE)
             End If
 
@@ -626,7 +626,7 @@ Partial Public Class UCWidebandEthanolBoost
     ''' Each coefficient multiplies x raised to its index. For example c1 = 2, c0 = 1 and the others
     ''' 0 at x = 3 gives 7. x ^ 0 is 1 even at x = 0, so c0 always acts as the constant.
     ''' </summary>
-    Private Function PiEvalutePolynomial(ByVal c5 As Double, ByVal c4 As Double, ByVal c3 As Double, ByVal c2 As Double, ByVal c1 As Double, ByVal c0 As Double, ByVal x As Double) As Double
+    Private Function PiEvaluatePolynomial(ByVal c5 As Double, ByVal c4 As Double, ByVal c3 As Double, ByVal c2 As Double, ByVal c1 As Double, ByVal c0 As Double, ByVal x As Double) As Double
         ' This subroutine calculates a fifth degree polynomial
 
         Return c5 * x ^ 5 + c4 * x ^ 4 + c3 * x ^ 3 + c2 * x ^ 2 + c1 * x ^ 1 + c0 * x ^ 0

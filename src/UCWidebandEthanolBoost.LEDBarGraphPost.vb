@@ -103,12 +103,12 @@ Partial Public Class UCWidebandEthanolBoost
     ''' the track bar changes it makes.
     ''' </summary>
     Private Function PostOrgLEDCheckLimit() As Boolean
-        Dim rangeControlOrg As New DevExpress.XtraEditors.RangeTrackBarControl
+        Dim rangeControlGrn As New DevExpress.XtraEditors.RangeTrackBarControl
         Dim rangeControlAdj As New DevExpress.XtraEditors.RangeTrackBarControl
         Dim rangeControlRed As New DevExpress.XtraEditors.RangeTrackBarControl
         ' These assignments point the locals at the form's own controls, so the EditValue changes
         ' below move the real track bars.
-        rangeControlOrg = rangeGrnLED
+        rangeControlGrn = rangeGrnLED
         rangeControlAdj = rangePostOrgLED
         If cbPostRedLED.Checked Then
             ' With red off, the local stays a new control that was never placed, so its Left of 0
@@ -119,23 +119,23 @@ Partial Public Class UCWidebandEthanolBoost
         ' When orange overlaps green and orange is a single point above 20, green is pushed down
         ' below it. Otherwise orange is pushed up. For example, with green ending at 15, an orange
         ' band of 15 to 18 becomes 16 to 18.
-        If (rangeControlAdj.Value.Minimum <= rangeControlOrg.Value.Maximum) And cbPostOrgLED.Checked Then ' Is organger lower the green lower
+        If (rangeControlAdj.Value.Minimum <= rangeControlGrn.Value.Maximum) And cbPostOrgLED.Checked Then ' Is organger lower the green lower
             If rangeControlAdj.Value.Maximum = rangeControlAdj.Value.Minimum Then ' Is orgmin = orgmax
                 If rangeControlAdj.Value.Maximum > 20 Then 'Is orgmax below the turning point
-                    If rangeControlOrg.Value.Maximum = rangeControlOrg.Value.Minimum Then
-                        rangeControlOrg.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum - 1, rangeControlAdj.Value.Maximum - 1)
+                    If rangeControlGrn.Value.Maximum = rangeControlGrn.Value.Minimum Then
+                        rangeControlGrn.EditValue = New TrackBarRange(rangeControlAdj.Value.Maximum - 1, rangeControlAdj.Value.Maximum - 1)
                     Else
-                        rangeControlOrg.EditValue = New TrackBarRange(Math.Min(rangeControlOrg.Value.Minimum, rangeControlAdj.Value.Minimum - 1), rangeControlAdj.Value.Minimum - 1)
+                        rangeControlGrn.EditValue = New TrackBarRange(Math.Min(rangeControlGrn.Value.Minimum, rangeControlAdj.Value.Minimum - 1), rangeControlAdj.Value.Minimum - 1)
                     End If
                 Else
                     If rangeControlAdj.Value.Maximum = rangeControlAdj.Value.Minimum Then
-                        rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, rangeControlOrg.Value.Maximum + 1)
+                        rangeControlAdj.EditValue = New TrackBarRange(rangeControlGrn.Value.Maximum + 1, rangeControlGrn.Value.Maximum + 1)
                     Else
-                        rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, rangeControlAdj.Value.Maximum)
+                        rangeControlAdj.EditValue = New TrackBarRange(rangeControlGrn.Value.Maximum + 1, rangeControlAdj.Value.Maximum)
                     End If
                 End If
             Else
-                rangeControlAdj.EditValue = New TrackBarRange(rangeControlOrg.Value.Maximum + 1, Math.Max(rangeControlAdj.Value.Maximum, rangeControlOrg.Value.Maximum + 1))
+                rangeControlAdj.EditValue = New TrackBarRange(rangeControlGrn.Value.Maximum + 1, Math.Max(rangeControlAdj.Value.Maximum, rangeControlGrn.Value.Maximum + 1))
             End If
         End If
 

@@ -326,7 +326,7 @@ Partial Public Class UCWidebandEthanolBoost
         If (cbPreOrgLED.Checked) Then
             PreOrgLED_Enable()
         Else
-            PreorgLED_Disable()
+            PreOrgLED_Disable()
         End If
 
         m_barGraphChanged = 1
@@ -355,7 +355,7 @@ Partial Public Class UCWidebandEthanolBoost
 
     End Sub
 
-    Private Sub PreorgLED_Disable()
+    Private Sub PreOrgLED_Disable()
 
         ' A disabled pre-orange is parked at 2..2 before its arc is hidden.
         rangePreOrgLED.EditValue = New TrackBarRange(2, 2)

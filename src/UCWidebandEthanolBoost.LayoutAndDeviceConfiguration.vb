@@ -168,46 +168,46 @@ Partial Public Class UCWidebandEthanolBoost
         GaugeControl1.Top = (grpLEDView.Height / 2) - (GaugeControl1.Height / 2) + 10
 
         'Position Preset Slider and Preset lable center of  grpDisplayOption
-        Dim CenterofgrpDisplayOption As Integer = grpDisplayOption.Width / 2
+        Dim GroupCenter As Integer = grpDisplayOption.Width / 2
 
-        sliderRed.Left = CenterofgrpDisplayOption - (sliderRed.Width / 2)
-        sliderGreen.Left = CenterofgrpDisplayOption - (sliderGreen.Width / 2)
-        sliderBlue.Left = CenterofgrpDisplayOption - (sliderBlue.Width / 2)
-        sliderIntensity.Left = CenterofgrpDisplayOption - (sliderIntensity.Width / 2)
+        sliderRed.Left = GroupCenter - (sliderRed.Width / 2)
+        sliderGreen.Left = GroupCenter - (sliderGreen.Width / 2)
+        sliderBlue.Left = GroupCenter - (sliderBlue.Width / 2)
+        sliderIntensity.Left = GroupCenter - (sliderIntensity.Width / 2)
 
-        lblPresets.Left = CenterofgrpDisplayOption - (lblPresets.Width / 2)
-        RadioGroup1.Left = CenterofgrpDisplayOption - (RadioGroup1.Width / 2)
+        lblPresets.Left = GroupCenter - (lblPresets.Width / 2)
+        RadioGroup1.Left = GroupCenter - (RadioGroup1.Width / 2)
 
         radioFlashType.Visible = False
         lblFlash.Visible = False
 
         'Centre Flash and Speed
-        CenterofgrpDisplayOption = grpAlarmFlash.Height / 2
+        GroupCenter = grpAlarmFlash.Height / 2
         ' lblDisplay.Top is assigned further down, so this reads the value left by the previous
         ' layout pass.
         lblFlash.Top = lblDisplay.Top
         radioFlashType.Top = (lblFlash.Bottom + (grpDisplayOption.Height * 0.02))
 
-        CenterofgrpDisplayOption = grpAlarmFlash.Width / 2
-        radioFlashType.Left = CenterofgrpDisplayOption - (radioFlashType.Width / 2)
-        lblFlash.Left = CenterofgrpDisplayOption - (lblFlash.Width / 2)
-        lblSpeed.Left = CenterofgrpDisplayOption - (lblSpeed.Width / 2)
+        GroupCenter = grpAlarmFlash.Width / 2
+        radioFlashType.Left = GroupCenter - (radioFlashType.Width / 2)
+        lblFlash.Left = GroupCenter - (lblFlash.Width / 2)
+        lblSpeed.Left = GroupCenter - (lblSpeed.Width / 2)
 
         radioFlashSpeed.Left = radioFlashType.Left
         lblSpeed.Top = lblDisplay.Top
         radioFlashSpeed.Top = (lblFlash.Bottom + (grpDisplayOption.Height * 0.02))
 
         'Dimmer
-        CenterofgrpDisplayOption = grpDimmer.Width / 2
-        radioDimmer.Left = CenterofgrpDisplayOption - (radioDimmer.Width / 2)
-        CenterofgrpDisplayOption = grpDimmer.Height / 2
-        radioDimmer.Top = CenterofgrpDisplayOption - (radioDimmer.Height / 2)
+        GroupCenter = grpDimmer.Width / 2
+        radioDimmer.Left = GroupCenter - (radioDimmer.Width / 2)
+        GroupCenter = grpDimmer.Height / 2
+        radioDimmer.Top = GroupCenter - (radioDimmer.Height / 2)
 
-        CenterofgrpDisplayOption = grpDisplayOption.Width / 2
-        lblDisplay.Left = CenterofgrpDisplayOption - (lblDisplay.Width / 2)
+        GroupCenter = grpDisplayOption.Width / 2
+        lblDisplay.Left = GroupCenter - (lblDisplay.Width / 2)
         lblDisplay.Top = grpDisplayOption.Top + (grpDisplayOption.Height * 0.1)
 
-        lblBarGraph.Left = CenterofgrpDisplayOption - (lblBarGraph.Width / 2) + 10
+        lblBarGraph.Left = GroupCenter - (lblBarGraph.Width / 2) + 10
         lblBarGraph.Top = grpDisplayOption.Top + (grpDisplayOption.Height * 0.5)
 
         ' The picture is vertically centred on its label and placed 10 px to its left.
@@ -216,24 +216,24 @@ Partial Public Class UCWidebandEthanolBoost
         picBarGraph.Top = (lblBarGraph.Top - (picBarGraph.Height / 2)) + (lblBarGraph.Height / 2)
         picBarGraph.Left = picLED.Left
 
-        radioDisplay.Left = CenterofgrpDisplayOption - (radioDisplay.Width / 2)
+        radioDisplay.Left = GroupCenter - (radioDisplay.Width / 2)
         radioDisplay.Top = picLED.Bottom + (grpDisplayOption.Height * 0.04)
 
-        radioSplit.Left = CenterofgrpDisplayOption - (radioSplit.Width / 2)
+        radioSplit.Left = GroupCenter - (radioSplit.Width / 2)
         radioSplit.Top = radioDisplay.Bottom + (grpDisplayOption.Height * 0.04)
 
-        lblSplit.Left = CenterofgrpDisplayOption - (lblSplit.Width / 2)
+        lblSplit.Left = GroupCenter - (lblSplit.Width / 2)
         lblSplit.Top = radioSplit.Top - lblSplit.Height - (radioSplit.Height * 0.04)
 
-        radioBarGraph.Left = CenterofgrpDisplayOption - (radioBarGraph.Width / 2)
+        radioBarGraph.Left = GroupCenter - (radioBarGraph.Width / 2)
         radioBarGraph.Top = picBarGraph.Bottom + (grpDisplayOption.Height * 0.04)
 
         grpFaceplateColor.Width = grpLiveGauges.Width * 0.2
         grpFaceplateColor.Left = grpLiveGauges.Width * 0.4
         grpFaceplateColor.Height = grpLiveGauges.Height * 0.5
 
-        CenterofgrpDisplayOption = grpFaceplateColor.Width / 2
-        radioFaceplateColor.Left = CenterofgrpDisplayOption - (radioFaceplateColor.Width / 2)
+        GroupCenter = grpFaceplateColor.Width / 2
+        radioFaceplateColor.Left = GroupCenter - (radioFaceplateColor.Width / 2)
 
         ' The faceplate group is half the live gauges height, so this grows the group only when it
         ' is under 40 px high; for example, 30 grows to 35.
@@ -293,11 +293,11 @@ Partial Public Class UCWidebandEthanolBoost
         End Select
     End Sub
 
-    Private Sub UCSafetyDevice_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub UCWidebandEthanolBoost_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         PiHandleResize()
     End Sub
 
-    Private Sub cboPressMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPressScale.SelectedIndexChanged
+    Private Sub cboPressScale_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPressScale.SelectedIndexChanged
         ' The previous mode is captured before it is overwritten, because the graph is cleared and
         ' reset only when the previous mode is zero or more.
         Dim CurrentPressureMode As Integer = m_PressureMode
@@ -309,7 +309,7 @@ Partial Public Class UCWidebandEthanolBoost
             TChart1.Axes.Bottom.Increment = 4
             TChart1.Axes.Bottom.Title.Caption = "Pressure (InHg + PSIg)"
             Label12.Text = "Alarm Press (InHg + PSIg):"
-            localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsPSIg_InHg
+            m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsPSIg_InHg
             m_PressureMode = ePressureMode.inHgPSIg
         ElseIf cboPressScale.SelectedIndex = 1 Then
             TChart1.Axes.Bottom.Maximum = 2.4F
@@ -317,7 +317,7 @@ Partial Public Class UCWidebandEthanolBoost
             TChart1.Axes.Bottom.Increment = 0.3F
             TChart1.Axes.Bottom.Title.Caption = "Pressure (Bar)"
             Label12.Text = "Alarm Press (Bar):"
-            localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsBAR
+            m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsBAR
             m_PressureMode = ePressureMode.Bar
         ElseIf cboPressScale.SelectedIndex = 2 Then
             TChart1.Axes.Bottom.Maximum = 0
@@ -325,7 +325,7 @@ Partial Public Class UCWidebandEthanolBoost
             TChart1.Axes.Bottom.Increment = 3
             TChart1.Axes.Bottom.Title.Caption = "Pressure (Vacuum in InHg)"
             Label12.Text = "Alarm Press (VAC in InHg):"
-            localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACInHg
+            m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACInHg
             m_PressureMode = ePressureMode.VACinHg
         ElseIf cboPressScale.SelectedIndex = 3 Then
             TChart1.Axes.Bottom.Maximum = 0
@@ -333,7 +333,7 @@ Partial Public Class UCWidebandEthanolBoost
             TChart1.Axes.Bottom.Increment = 0.1
             TChart1.Axes.Bottom.Title.Caption = "Pressure (Vacuum in Bar)"
             Label12.Text = "Alarm Press (VAC in Bar):"
-            localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACBar
+            m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACBar
             m_PressureMode = ePressureMode.VACbar
         End If
 
@@ -357,7 +357,7 @@ Partial Public Class UCWidebandEthanolBoost
             TChart1.Axes.Left.Minimum = 8
             TCAFRPoints.Title = "AFR vs Pressure"
             Label13.Text = "Alarm AFR:"
-            localLimitLineDragOffset = localLimitLineDragOffsetAFR
+            m_LimitLineDragOffset = m_LimitLineDragOffsetAFR
             m_AFRMode = eAFRMode.AFR
         ElseIf cboAFRScale.SelectedIndex = 1 Then
             TChart1.Axes.Left.Title.Caption = "Lambda"
@@ -366,7 +366,7 @@ Partial Public Class UCWidebandEthanolBoost
             TChart1.Axes.Left.Minimum = m_MINDISPLAYEDLAMBDA
             TCAFRPoints.Title = "Lambda vs Pressure"
             Label13.Text = "Alarm Lambda:"
-            localLimitLineDragOffset = localLimitLineDragOffsetLambda
+            m_LimitLineDragOffset = m_LimitLineDragOffsetLambda
             m_AFRMode = eAFRMode.Lambda
         End If
 
@@ -436,29 +436,29 @@ Partial Public Class UCWidebandEthanolBoost
             If m_WidebandEthanolBoost.DeviceConfigurationData.PressureMode = 0 Then
                 Label12.Text = "Alarm Press (PSIg + InHg):"
                 cboPressScale.SelectedIndex = 0
-                localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsPSIg_InHg
+                m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsPSIg_InHg
             ElseIf m_WidebandEthanolBoost.DeviceConfigurationData.PressureMode = 1 Then
                 Label12.Text = "Alarm Press (Bar):"
                 cboPressScale.SelectedIndex = 1
-                localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsBAR
+                m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsBAR
             ElseIf m_WidebandEthanolBoost.DeviceConfigurationData.PressureMode = 2 Then
                 Label12.Text = "Alarm Press (VAC in InHg):"
                 cboPressScale.SelectedIndex = 2
-                localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACInHg
+                m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACInHg
             ElseIf m_WidebandEthanolBoost.DeviceConfigurationData.PressureMode = 3 Then
                 Label12.Text = "Alarm Press (VAC in Bar):"
                 cboPressScale.SelectedIndex = 3
-                localBreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACBar
+                m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACBar
             End If
 
             If m_WidebandEthanolBoost.DeviceConfigurationData.AFRMode = 0 Then
                 Label13.Text = "Alarm AFR:"
                 cboAFRScale.SelectedIndex = 0
-                localLimitLineDragOffset = localLimitLineDragOffsetAFR
+                m_LimitLineDragOffset = m_LimitLineDragOffsetAFR
             ElseIf m_WidebandEthanolBoost.DeviceConfigurationData.AFRMode = 1 Then
                 Label13.Text = "Alarm Lambda:"
                 cboAFRScale.SelectedIndex = 1
-                localLimitLineDragOffset = localLimitLineDragOffsetLambda
+                m_LimitLineDragOffset = m_LimitLineDragOffsetLambda
             End If
 
             ' A stored value of 127 selects the first entry; any other value is used directly as
@@ -469,7 +469,7 @@ Partial Public Class UCWidebandEthanolBoost
                 cboPulsesPerRev.SelectedIndex = m_WidebandEthanolBoost.DeviceConfigurationData.RPMPulsesPerRev
             End If
 
-            'UGLY HACK - This only works because of the cboPressMode change event, but not called as setting modes to same value
+            'UGLY HACK - This only works because of the cboPressScale change event, but not called as setting modes to same value
             Call PiUpdateTChartLimitLines()
 
             'Calculate the Maximum Limit

@@ -246,7 +246,7 @@ Partial Public Class UCWidebandEthanolBoost
     '======================================================================================
     Private Sub TCDragPointUpper_Drag(ByVal sender As DragPoint, ByVal index As Integer) Handles TCDragPointUpper.Drag
         Dim LineSeries As Series = sender.Series
-        Dim GenericLineSeries As Series = TCLowerLimitLine
+        Dim LowerLineSeries As Series = TCLowerLimitLine
         Dim newYValue As Double = LineSeries.YValues(index)
 
         'Do not allow drag point to go below LowerLimit drag point or above the
@@ -258,8 +258,8 @@ Partial Public Class UCWidebandEthanolBoost
 
         ' Both tests use the value read before either clamp, and the gap test runs second, so
         ' staying above the lower line takes precedence over the axis maximum.
-        If newYValue <= GenericLineSeries.YValues(index) + localLimitLineDragOffset Then
-            LineSeries.YValues(index) = GenericLineSeries.YValues(index) + localLimitLineDragOffset
+        If newYValue <= LowerLineSeries.YValues(index) + m_LimitLineDragOffset Then
+            LineSeries.YValues(index) = LowerLineSeries.YValues(index) + m_LimitLineDragOffset
             Exit Sub
         End If
     End Sub
@@ -275,13 +275,13 @@ Partial Public Class UCWidebandEthanolBoost
     '======================================================================================
     Private Sub TCDragPointLower_Drag(ByVal sender As DragPoint, ByVal index As Integer) Handles TCDragPointLower.Drag
         Dim LineSeries As Series = sender.Series
-        Dim GenericLineSeries As Series = TCUpperLimitLine
+        Dim UpperLineSeries As Series = TCUpperLimitLine
         Dim newYValue As Double = LineSeries.YValues(index)
 
         'Do not let lower limit drag pointer to go above the upper limit, or 
         'lower than the minimum of the verticle axis value
-        If newYValue >= GenericLineSeries.YValues(index) - localLimitLineDragOffset Then
-            LineSeries.YValues(index) = GenericLineSeries.YValues(index) - localLimitLineDragOffset
+        If newYValue >= UpperLineSeries.YValues(index) - m_LimitLineDragOffset Then
+            LineSeries.YValues(index) = UpperLineSeries.YValues(index) - m_LimitLineDragOffset
         End If
 
         If newYValue < LineSeries.GetVertAxis.Minimum Then
@@ -512,12 +512,12 @@ Partial Public Class UCWidebandEthanolBoost
     '=          displayed to user.
     '======================================================================================
     Private Function LimitNewYPosition(ByVal eSeries As eCurrentDragPointSeries, ByVal index As Integer, ByVal dY As Single) As Single
-        Dim PixelsPerYUnit As Single
+        Dim YUnitsPerPixel As Single
 
         ' TChart1.Height is the whole control's height in pixels, so this is axis units per pixel.
         ' For an axis from 10 to 20 on a 400 px chart it is 0.025, and an 8 px mouse move shifts
         ' the line by 0.2.
-        PixelsPerYUnit = (TChart1.Axes.Left.Maximum - TChart1.Axes.Left.Minimum) / TChart1.Height
+        YUnitsPerPixel = (TChart1.Axes.Left.Maximum - TChart1.Axes.Left.Minimum) / TChart1.Height
 
         If eSeries = eCurrentDragPointSeries.Upper Then
             Dim UpperLimitLine, LowerLimitLine As Series
@@ -525,15 +525,15 @@ Partial Public Class UCWidebandEthanolBoost
 
             UpperLimitLine = TCUpperLimitLine
             LowerLimitLine = TCLowerLimitLine
-            newY = UpperLimitLine.YValues(index) + (dY * PixelsPerYUnit)
+            newY = UpperLimitLine.YValues(index) + (dY * YUnitsPerPixel)
 
             If newY > UpperLimitLine.GetVertAxis.Maximum Then 'check if new point is greater than maximum boundary of the axis
                 newY = UpperLimitLine.GetVertAxis.Maximum
             End If
-            ' This gap check runs last, so keeping localLimitLineDragOffset above the lower line
+            ' This gap check runs last, so keeping m_LimitLineDragOffset above the lower line
             ' wins over the axis-maximum clamp.
-            If newY <= LowerLimitLine.YValues(index) + localLimitLineDragOffset Then 'Don't let upper limit line go beneath lower limit line
-                newY = LowerLimitLine.YValues(index) + localLimitLineDragOffset
+            If newY <= LowerLimitLine.YValues(index) + m_LimitLineDragOffset Then 'Don't let upper limit line go beneath lower limit line
+                newY = LowerLimitLine.YValues(index) + m_LimitLineDragOffset
             End If
             Return CSng(newY)
         Else
@@ -542,12 +542,12 @@ Partial Public Class UCWidebandEthanolBoost
 
             LowerLimitLine = TCLowerLimitLine
             UpperLimitLine = TCUpperLimitLine
-            newY = LowerLimitLine.YValues(index) + (dY * PixelsPerYUnit)
+            newY = LowerLimitLine.YValues(index) + (dY * YUnitsPerPixel)
 
             ' The axis-minimum clamp runs after this, so for the lower line the axis bound wins
             ' over the gap to the upper line.
-            If newY >= UpperLimitLine.YValues(index) - localLimitLineDragOffset Then  'Don't let the lower limit line go above the upper limit line
-                newY = UpperLimitLine.YValues(index) - localLimitLineDragOffset
+            If newY >= UpperLimitLine.YValues(index) - m_LimitLineDragOffset Then  'Don't let the lower limit line go above the upper limit line
+                newY = UpperLimitLine.YValues(index) - m_LimitLineDragOffset
             End If
             If newY < LowerLimitLine.GetVertAxis.Minimum Then 'Do not let lower drag point go less than the minimum boundary of the axis
                 newY = LowerLimitLine.GetVertAxis.Minimum
@@ -648,8 +648,8 @@ Partial Public Class UCWidebandEthanolBoost
         ' instead.
         If originalYPosition + increment < TCLowerLimitLine.GetVertAxis.Minimum Then
             TCLowerLimitLine.YValues(index) = TCLowerLimitLine.GetVertAxis.Minimum
-        ElseIf originalYPosition + increment > TCUpperLimitLine.YValues(index) - localLimitLineDragOffset Then
-            TCLowerLimitLine.YValues(index) = TCUpperLimitLine.YValues(index) - localLimitLineDragOffset
+        ElseIf originalYPosition + increment > TCUpperLimitLine.YValues(index) - m_LimitLineDragOffset Then
+            TCLowerLimitLine.YValues(index) = TCUpperLimitLine.YValues(index) - m_LimitLineDragOffset
         Else
             TCLowerLimitLine.YValues(index) += increment
         End If
@@ -685,8 +685,8 @@ Partial Public Class UCWidebandEthanolBoost
                     TCUpperLimitLine.YValues(index) += increment
                 End If
             End If
-        ElseIf originalYPosition + increment < TCLowerLimitLine.YValues(index) + localLimitLineDragOffset Then
-            TCUpperLimitLine.YValues(index) = TCLowerLimitLine.YValues(index) + localLimitLineDragOffset
+        ElseIf originalYPosition + increment < TCLowerLimitLine.YValues(index) + m_LimitLineDragOffset Then
+            TCUpperLimitLine.YValues(index) = TCLowerLimitLine.YValues(index) + m_LimitLineDragOffset
         Else
             TCUpperLimitLine.YValues(index) += increment
         End If
@@ -721,13 +721,13 @@ Partial Public Class UCWidebandEthanolBoost
     '= Uses: CWidebandEthanolBoost model
     '======================================================================================
     Private Sub PiUpdateTChartLimitLines()
-        ' Both lines take the same localBreakPoints X values, so index i is the same pressure on
+        ' Both lines take the same m_BreakPoints X values, so index i is the same pressure on
         ' each line. The crossing checks that read the other line's YValues(index) depend on this.
         TCUpperLimitLine.Clear()
         TCLowerLimitLine.Clear()
         With m_WidebandEthanolBoost
-            TCUpperLimitLine.Add(localBreakPoints, .DeviceConfigurationData.UpperLimit)
-            TCLowerLimitLine.Add(localBreakPoints, .DeviceConfigurationData.LowerLimit)
+            TCUpperLimitLine.Add(m_BreakPoints, .DeviceConfigurationData.UpperLimit)
+            TCLowerLimitLine.Add(m_BreakPoints, .DeviceConfigurationData.LowerLimit)
         End With
     End Sub
 
