@@ -65,35 +65,35 @@ Partial Public Class UCWidebandEthanolBoost
                 ' The default lower limit sits one unit below the smallest logged reading and is
                 ' held at 8.0 or more.
                 DefaultLowerLimitAFR = MinAFR - 1
-                If (DefaultLowerLimitAFR < 8.0) Then DefaultLowerLimitAFR = 8.0
+                If (DefaultLowerLimitAFR < m_MINDISPLAYEDAFR) Then DefaultLowerLimitAFR = m_MINDISPLAYEDAFR
 
                 ' m_UpperAFROffsets is a percentage. An offset of 10 adds 10.5 * 0.1 = 1.05 to the
                 ' band maximum before the 18.5 cap.
                 UpperLimitCap = MaximumData + 10.5F * (0.01 * m_UpperAFROffsets(index))
-                If UpperLimitCap > 18.5 Then
-                    UpperLimitCap = 18.5
+                If UpperLimitCap > m_MAXDISPLAYEDAFR Then
+                    UpperLimitCap = m_MAXDISPLAYEDAFR
                 End If
 
-                LowerLimitCap = 8.0
+                LowerLimitCap = m_MINDISPLAYEDAFR
                 MinOffset = m_LimitLineDragOffsetAFR
-                MaxLimitCap = 18.5
+                MaxLimitCap = m_MAXDISPLAYEDAFR
             ElseIf (m_AFRMode = eAFRMode.Lambda) Then 'lambda
                 DefaultLowerLimitAFR = MinAFR - 0.06802721088435375
                 If DefaultLowerLimitAFR < m_MINDISPLAYEDLAMBDA Then
-                    DefaultLowerLimitAFR = 0.544217
+                    DefaultLowerLimitAFR = m_MINDISPLAYEDLAMBDA
                 End If
 
                 ' This is the same percentage offset as in AFR mode, scaled with 0.748283 instead
                 ' of 10.5.
                 UpperLimitCap = MaximumData + 0.748283 * (0.01 * m_UpperAFROffsets(index))
                 If UpperLimitCap > m_MAXDISPLAYEDLAMBDA Then
-                    UpperLimitCap = 1.2925
+                    UpperLimitCap = m_MAXDISPLAYEDLAMBDA
                 End If
 
 
                 MinOffset = m_LimitLineDragOffsetLambda
-                LowerLimitCap = 0.544217
-                MaxLimitCap = 1.2925
+                LowerLimitCap = m_MINDISPLAYEDLAMBDA
+                MaxLimitCap = m_MAXDISPLAYEDLAMBDA
             End If
 
             ' A band with no usable reading returns 0 from both compute functions. It then reuses
@@ -203,10 +203,10 @@ Partial Public Class UCWidebandEthanolBoost
             ' The chart keeps 5% headroom above the largest reading, so a maximum of 12 gives an
             ' axis maximum of 12.6. Values outside the displayable range use the fixed maximum
             ' instead.
-            If MaxAFR > 8.0 And MaxAFR < 18.5 Then
+            If MaxAFR > m_MINDISPLAYEDAFR And MaxAFR < m_MAXDISPLAYEDAFR Then
                 TChart1.Axes.Left.Maximum = MaxAFR + MaxAFR * 0.05
             Else
-                TChart1.Axes.Left.Maximum = 18.5
+                TChart1.Axes.Left.Maximum = m_MAXDISPLAYEDAFR
             End If
 
         ElseIf (m_AFRMode = eAFRMode.Lambda) Then

@@ -283,9 +283,9 @@ Partial Public Class UCWidebandEthanolBoost
         ' In AFR mode the top of the Y axis is set to 18.5, and in Lambda mode to 1.2585. With no
         ' mode set, the current maximum is kept.
         If m_AFRMode = eAFRMode.AFR Then
-            TChart1.Axes.Left.Maximum = 18.5F
+            TChart1.Axes.Left.Maximum = m_TYPICALMAXDISPLAYEDAFR
         ElseIf m_AFRMode = eAFRMode.Lambda Then
-            TChart1.Axes.Left.Maximum = 1.2585F
+            TChart1.Axes.Left.Maximum = m_TYPICALMAXDISPLAYEDLAMBDA
         End If
 
         With m_WidebandEthanolBoost
@@ -308,7 +308,7 @@ Partial Public Class UCWidebandEthanolBoost
 
         'Initialize the ToolTip control.
 
-        ToolTip1.AutoPopDelay = m_MAXCHARTPOINTS
+        ToolTip1.AutoPopDelay = 5000
         ToolTip1.InitialDelay = 1000
         ToolTip1.ReshowDelay = 500
         ToolTip1.ShowAlways = True
@@ -386,8 +386,8 @@ Partial Public Class UCWidebandEthanolBoost
 
         ' 15104 points is treated as a full logger. For example, 7552 points logged gives 50 on
         ' the bar and "50.0%" on the label.
-        prgLogger.Value = CInt(m_WidebandEthanolBoost.PeriodicData.PointsLogged / 15104 * 100)
-        lblLogger.Text = (m_WidebandEthanolBoost.PeriodicData.PointsLogged / 15104 * 100).ToString("N1") & "%"
+        prgLogger.Value = CInt(m_WidebandEthanolBoost.PeriodicData.PointsLogged / m_MAXPAGECOUNT * 100)
+        lblLogger.Text = (m_WidebandEthanolBoost.PeriodicData.PointsLogged / m_MAXPAGECOUNT * 100).ToString("N1") & "%"
 
         ' States not listed here leave the previous image and text in place.
         Select Case m_WidebandEthanolBoost.PeriodicData.SystemStatus

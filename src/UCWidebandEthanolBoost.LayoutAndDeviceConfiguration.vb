@@ -11,7 +11,7 @@ Partial Public Class UCWidebandEthanolBoost
         Const NumberTeeChartAnnotation As Integer = 500
 
         'Graph
-        TChart1.Height = TChart1.Parent.Height - grpConfig.Height - grpRPM.Height - m_TYPICALMAXDISPLAYEDPRESSURE_PSI
+        TChart1.Height = TChart1.Parent.Height - grpConfig.Height - grpRPM.Height - 30
         TChart1.Width = TChart1.Parent.Width - TableLayoutPanel1.Width - 5
 
         TableLayoutPanel1.Top = TChart1.Top
@@ -304,32 +304,32 @@ Partial Public Class UCWidebandEthanolBoost
 
         If cboPressScale.SelectedIndex = 0 Then
             'Update Units, GUI and variables
-            TChart1.Axes.Bottom.Maximum = 32
-            TChart1.Axes.Bottom.Minimum = -8
+            TChart1.Axes.Bottom.Maximum = m_MAXDISPLAYEDPRESSURE_PSI
+            TChart1.Axes.Bottom.Minimum = m_MINDISPLAYEDPRESSURE_PSI
             TChart1.Axes.Bottom.Increment = 4
             TChart1.Axes.Bottom.Title.Caption = "Pressure (InHg + PSIg)"
             Label12.Text = "Alarm Press (InHg + PSIg):"
             m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsPSIg_InHg
             m_PressureMode = ePressureMode.inHgPSIg
         ElseIf cboPressScale.SelectedIndex = 1 Then
-            TChart1.Axes.Bottom.Maximum = 2.4F
-            TChart1.Axes.Bottom.Minimum = -0.6F
+            TChart1.Axes.Bottom.Maximum = m_MAXDISPLAYEDPRESSURE_BAR
+            TChart1.Axes.Bottom.Minimum = m_MINDISPLAYEDPRESSURE_BAR
             TChart1.Axes.Bottom.Increment = 0.3F
             TChart1.Axes.Bottom.Title.Caption = "Pressure (Bar)"
             Label12.Text = "Alarm Press (Bar):"
             m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsBAR
             m_PressureMode = ePressureMode.Bar
         ElseIf cboPressScale.SelectedIndex = 2 Then
-            TChart1.Axes.Bottom.Maximum = 0
-            TChart1.Axes.Bottom.Minimum = -30
+            TChart1.Axes.Bottom.Maximum = m_MAXDISPLAYEDPRESSURE_VACInHg
+            TChart1.Axes.Bottom.Minimum = m_MINDISPLAYEDPRESSURE_VACInHg
             TChart1.Axes.Bottom.Increment = 3
             TChart1.Axes.Bottom.Title.Caption = "Pressure (Vacuum in InHg)"
             Label12.Text = "Alarm Press (VAC in InHg):"
             m_BreakPoints = m_WidebandEthanolBoost.DeviceConfigurationData.BreakpointsVACInHg
             m_PressureMode = ePressureMode.VACinHg
         ElseIf cboPressScale.SelectedIndex = 3 Then
-            TChart1.Axes.Bottom.Maximum = 0
-            TChart1.Axes.Bottom.Minimum = -1
+            TChart1.Axes.Bottom.Maximum = m_MAXDISPLAYEDPRESSURE_VACBar
+            TChart1.Axes.Bottom.Minimum = m_MINDISPLAYEDPRESSURE_VACBar
             TChart1.Axes.Bottom.Increment = 0.1
             TChart1.Axes.Bottom.Title.Caption = "Pressure (Vacuum in Bar)"
             Label12.Text = "Alarm Press (VAC in Bar):"
@@ -353,8 +353,8 @@ Partial Public Class UCWidebandEthanolBoost
         If cboAFRScale.SelectedIndex = 0 Then
             TChart1.Axes.Left.Title.Caption = "Air to Fuel Ratio"
             TChart1.Axes.Left.Increment = 1
-            TChart1.Axes.Left.Maximum = 18.5
-            TChart1.Axes.Left.Minimum = 8
+            TChart1.Axes.Left.Maximum = m_TYPICALMAXDISPLAYEDAFR
+            TChart1.Axes.Left.Minimum = m_MINDISPLAYEDAFR
             TCAFRPoints.Title = "AFR vs Pressure"
             Label13.Text = "Alarm AFR:"
             m_LimitLineDragOffset = m_LimitLineDragOffsetAFR
@@ -362,7 +362,7 @@ Partial Public Class UCWidebandEthanolBoost
         ElseIf cboAFRScale.SelectedIndex = 1 Then
             TChart1.Axes.Left.Title.Caption = "Lambda"
             TChart1.Axes.Left.Increment = 0.06802721088435375
-            TChart1.Axes.Left.Maximum = 1.2584999799728394
+            TChart1.Axes.Left.Maximum = m_TYPICALMAXDISPLAYEDLAMBDA
             TChart1.Axes.Left.Minimum = m_MINDISPLAYEDLAMBDA
             TCAFRPoints.Title = "Lambda vs Pressure"
             Label13.Text = "Alarm Lambda:"

@@ -385,7 +385,7 @@ Partial Public Class UCWidebandEthanolBoost
 
             'Find the closest point to the cursor and allow to drag 
             ' First check if cursor is less than 250 units from closest point
-            If dYHighDistance < dYLowDistance And dYHighDistance < 250 Then
+            If dYHighDistance < dYLowDistance And dYHighDistance < m_MAXCLICKDISTANCE Then
                 'upper limit point closest
                 m_eCurrentDragPointSeries = eCurrentDragPointSeries.Upper
 
@@ -394,7 +394,7 @@ Partial Public Class UCWidebandEthanolBoost
                 m_PointIndex = DragPointUpperIndex
 
                 Me.Cursor = Cursors.SizeNS
-            ElseIf dYHighDistance >= dYLowDistance And dYLowDistance < 250 Then
+            ElseIf dYHighDistance >= dYLowDistance And dYLowDistance < m_MAXCLICKDISTANCE Then
                 'Lower limit point closest
                 m_eCurrentDragPointSeries = eCurrentDragPointSeries.Lower
 
@@ -675,7 +675,7 @@ Partial Public Class UCWidebandEthanolBoost
         ' step of 0.1 the axis becomes 18.1; once a step would pass the cap, the key does nothing.
         If originalYPosition + increment > TCUpperLimitLine.GetVertAxis.Maximum Then
             If m_AFRMode = eAFRMode.AFR Then
-                If TChart1.Axes.Left.Maximum + increment <= 18.5 Then
+                If TChart1.Axes.Left.Maximum + increment <= m_MAXDISPLAYEDAFR Then
                     TChart1.Axes.Left.Maximum += increment
                     TCUpperLimitLine.YValues(index) += increment
                 End If
