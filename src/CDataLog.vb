@@ -261,7 +261,7 @@ Public Class CDataLog
 
         Dim FileStream As System.IO.FileStream = New System.IO.FileStream(FilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         Dim pp As CWidebandEthanolBoost.PointPair
-        Dim BinaryReader As System.IO.BinaryReader = New System.IO.BinaryReader(CType(FileStream, System.IO.Stream))
+        Dim BinaryReader As System.IO.BinaryReader = New System.IO.BinaryReader(FileStream)
 
         Try
             ' Each record is four UInt16 values, 8 bytes. The loop ends only when a read throws,
@@ -370,7 +370,7 @@ Public Class CDataLog
 
                 DP = CType(m_DataPoints(X0), m_DataPoint)
 
-                PressureData(X0) = CSng(DP.Pressure_PSIg)
+                PressureData(X0) = DP.Pressure_PSIg
                 ' Lambda is turned into gasoline AFR, so 1.0 gives 14.7.
                 LambdaData(X0) = CSng(DP.Lambda * 14.7)
                 ' RevPerMinute carries ethanol content in its low byte and fuel temperature in its
@@ -391,9 +391,9 @@ Public Class CDataLog
                 UpperLimitData(X0) = CSng(DP.UpperLimit * 14.7)
 
                 If DP.AlarmSource <> eAlarmSource.NoSource Then
-                    AlarmStateData(X0) = CByte(1)
+                    AlarmStateData(X0) = 1
                 Else
-                    AlarmStateData(X0) = CByte(0)
+                    AlarmStateData(X0) = 0
                 End If
 
                 AlarmSourceData(X0) = CByte(DP.AlarmSource)
@@ -593,7 +593,7 @@ Public Class CDataLog
 
             For X0 = 0 To LambdaArray.GetUpperBound(0)
                 DP = CType(m_DataPoints(Start), m_DataPoint)
-                LambdaArray(X0) = CSng(DP.Lambda)
+                LambdaArray(X0) = DP.Lambda
                 Start += 1
             Next
 

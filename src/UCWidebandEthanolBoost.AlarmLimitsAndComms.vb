@@ -609,7 +609,7 @@ Partial Public Class UCWidebandEthanolBoost
 
                                 Case 1
                                     If Not (m_WidebandEthanolBoost.DataLog.ToSTF(.FileName, m_WidebandEthanolBoost.DeviceConfigurationData)) Then
-                                        MsgBox("File I/O Error.  Unable to save to file to " & .FileName.ToString)
+                                        MsgBox("File I/O Error.  Unable to save to file to " & .FileName)
                                     Else
                                         ' The folder is remembered only after a successful write.
                                         My.Settings.SavePath = System.IO.Path.GetDirectoryName(.FileName)
@@ -619,7 +619,7 @@ Partial Public Class UCWidebandEthanolBoost
 
                                 Case 2 'CSV
                                     If Not m_WidebandEthanolBoost.DataLog.ToCSV(.FileName) Then
-                                        MsgBox("File I/O Error.  Unable to save to " & .FileName.ToString)
+                                        MsgBox("File I/O Error.  Unable to save to " & .FileName)
                                     Else
                                         My.Settings.SavePath = System.IO.Path.GetDirectoryName(.FileName)
                                         My.Settings.Save()
@@ -636,7 +636,7 @@ Partial Public Class UCWidebandEthanolBoost
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
         SaveFileDialog1.Dispose()
 

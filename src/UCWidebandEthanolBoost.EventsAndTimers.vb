@@ -339,7 +339,7 @@ Partial Public Class UCWidebandEthanolBoost
             Label11.Enabled = False
             ' With reset disabled, the device is sent a reset time of 99. Unchecking sends the
             ' spin box value again instead.
-            m_WidebandEthanolBoost.DeviceConfigurationData.AlarmResetTime = Convert.ToUInt16(99)
+            m_WidebandEthanolBoost.DeviceConfigurationData.AlarmResetTime = 99
         Else
             nudAlarmResetTime.Enabled = True
             Label11.Enabled = True

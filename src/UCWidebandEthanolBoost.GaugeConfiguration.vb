@@ -523,10 +523,7 @@ Partial Public Class UCWidebandEthanolBoost
     Private Sub RadioGroup1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioGroup1.SelectedIndexChanged
         ' Set one of the preset colors.  Called from GUI
         Dim radio As DevExpress.XtraEditors.Repository.RepositoryItemRadioGroup
-        Dim index As Integer
         Dim presetName As String
-
-        index = RadioGroup1.SelectedIndex
 
         ' Set the index of the page selector
         radio = CType(RadioGroup1.Properties, DevExpress.XtraEditors.Repository.RepositoryItemRadioGroup)
@@ -535,7 +532,7 @@ Partial Public Class UCWidebandEthanolBoost
         If (RadioGroup1.SelectedIndex >= 0) Then
             ' The item Value string is the preset key, so it must match one of the names tested
             ' below. Any other value does nothing.
-            presetName = CType(radio.Items(CType(RadioGroup1.SelectedIndex, Integer)).Value, String)
+            presetName = CType(radio.Items(RadioGroup1.SelectedIndex).Value, String)
             If (presetName = "RED") Then
                 PiSetSlidersFromRawArray(CWidebandEthanolBoost.RGB_RED)
             ElseIf (presetName = "CIVICWHITE") Then

@@ -164,7 +164,6 @@ Partial Public Class UCWidebandEthanolBoost
     End Function
 
     Private Sub PostOrgLEDView_Update()
-        Dim rangeCollection As RangeCollection
 
         ArcScaleComponent9.BeginUpdate()
         ' Orange paint shows the band as on. Clear reuses this same range object and paints it
@@ -175,9 +174,8 @@ Partial Public Class UCWidebandEthanolBoost
         ' The name tags this range in the scale's collection, and the red band uses "5".
         arcScaleRangePostOrg.Name = "4"
 
-        rangeCollection = ArcScaleComponent9.Ranges
         ' The same range object is added again on every update.
-        rangeCollection.AddRange(New IRange() {arcScaleRangePostOrg})
+        ArcScaleComponent9.Ranges.AddRange(New IRange() {arcScaleRangePostOrg})
         ArcScaleComponent9.EndUpdate()
     End Sub
 
@@ -187,7 +185,6 @@ Partial Public Class UCWidebandEthanolBoost
     Private Sub PostOrgLEDView_Clear()
         Dim rangeMax As Byte
         Dim rangeMin As Byte
-        Dim rangeCollection As RangeCollection
 
         rangeMin = CType(arcScaleRangePostOrg.StartValue, Byte)
         rangeMax = CType(arcScaleRangePostOrg.EndValue, Byte)
@@ -198,8 +195,7 @@ Partial Public Class UCWidebandEthanolBoost
         arcScaleRangePostOrg.StartValue = rangeMin - m_LEDBarGraphMinOffset
         arcScaleRangePostOrg.Name = "4"
 
-        rangeCollection = ArcScaleComponent9.Ranges
-        rangeCollection.AddRange(New IRange() {arcScaleRangePostOrg})
+        ArcScaleComponent9.Ranges.AddRange(New IRange() {arcScaleRangePostOrg})
         ArcScaleComponent9.EndUpdate()
     End Sub
 
@@ -301,7 +297,6 @@ Partial Public Class UCWidebandEthanolBoost
     End Function
 
     Private Sub PostRedLEDView_Update()
-        Dim rangeCollection As RangeCollection
 
         ArcScaleComponent9.BeginUpdate()
         arcScaleRangePostRed.AppearanceRange.ContentBrush = New SolidBrushObject(Color.Red)
@@ -309,15 +304,13 @@ Partial Public Class UCWidebandEthanolBoost
         arcScaleRangePostRed.StartValue = Me.rangePostRedLED.Value.Minimum - m_LEDBarGraphMinOffset
         arcScaleRangePostRed.Name = "5"
 
-        rangeCollection = ArcScaleComponent9.Ranges
-        rangeCollection.AddRange(New IRange() {arcScaleRangePostRed})
+        ArcScaleComponent9.Ranges.AddRange(New IRange() {arcScaleRangePostRed})
         ArcScaleComponent9.EndUpdate()
     End Sub
 
     Private Sub PostRedLEDView_Clear()
         Dim rangeMax As Byte
         Dim rangeMin As Byte
-        Dim rangeCollection As RangeCollection
 
         rangeMin = CType(arcScaleRangePostRed.StartValue, Byte)
         rangeMax = CType(arcScaleRangePostRed.EndValue, Byte)
@@ -328,8 +321,7 @@ Partial Public Class UCWidebandEthanolBoost
         arcScaleRangePostRed.StartValue = rangeMin - m_LEDBarGraphMinOffset
         arcScaleRangePostRed.Name = "5"
 
-        rangeCollection = ArcScaleComponent9.Ranges
-        rangeCollection.AddRange(New IRange() {arcScaleRangePostRed})
+        ArcScaleComponent9.Ranges.AddRange(New IRange() {arcScaleRangePostRed})
         ArcScaleComponent9.EndUpdate()
     End Sub
 

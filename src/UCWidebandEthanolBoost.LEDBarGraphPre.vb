@@ -44,8 +44,6 @@ Partial Public Class UCWidebandEthanolBoost
     Private Function PreRedLEDCheckLimit() As Boolean
 
         Dim rngTrackBarPre As New RangeTrackBarControl
-        Dim limitValue As Boolean
-
         Dim nextrngTrackBar As New RangeTrackBarControl
 
         rngTrackBarPre = rangePreRedLED
@@ -213,8 +211,6 @@ Partial Public Class UCWidebandEthanolBoost
     Private Function PreOrgLEDCheckLimit() As Boolean
 
         Dim rngTrackBarPre As New RangeTrackBarControl
-
-        Dim limitValue As Boolean
 
         ' When pre-red is unchecked, this stays a new, unplaced control whose Left is 0. The Left
         ' = 0 test below then skips the red check, so the real pre-red slider must not sit at Left
@@ -396,8 +392,6 @@ Partial Public Class UCWidebandEthanolBoost
     Private Function GrnLEDCheckLimit() As Boolean
 
         Dim rngTrackBarGrn As New RangeTrackBarControl
-        Dim limitValue As Boolean
-
         Dim nextrngTrackBarPre As New RangeTrackBarControl
         ' If neither LED on a side is checked, that side's control stays unplaced with Left 0, and
         ' that side's check is skipped.

@@ -413,12 +413,12 @@ Partial Public Class UCWidebandEthanolBoost
 
             'Update GUI values = these can only change if the software is updated - it not actually possible to update just these values
 
-            nudGuardTime.Value = CInt(m_WidebandEthanolBoost.DeviceConfigurationData.GuardTime)
+            nudGuardTime.Value = m_WidebandEthanolBoost.DeviceConfigurationData.GuardTime
             ' A reset time of 99 is Disable Reset; the spin box keeps its value.
             If m_WidebandEthanolBoost.DeviceConfigurationData.AlarmResetTime = 99 Then
                 chkDisableReset.Checked = True
             Else
-                nudAlarmResetTime.Value = CInt(m_WidebandEthanolBoost.DeviceConfigurationData.AlarmResetTime)
+                nudAlarmResetTime.Value = m_WidebandEthanolBoost.DeviceConfigurationData.AlarmResetTime
                 chkDisableReset.Checked = False
             End If
 

@@ -32,7 +32,7 @@ Partial Public Class UCWidebandEthanolBoost
 
             If chkDisableReset.Checked = True Then
                 ' When reset is disabled, 99 is stored and the numeric box is not read.
-                .DeviceConfigurationData.AlarmResetTime = Convert.ToUInt16(99)
+                .DeviceConfigurationData.AlarmResetTime = 99
             Else
                 .DeviceConfigurationData.AlarmResetTime = Convert.ToUInt16(nudAlarmResetTime.Value)
             End If
@@ -51,7 +51,7 @@ Partial Public Class UCWidebandEthanolBoost
             If cboPulsesPerRev.SelectedIndex() > 0 And cboPulsesPerRev.SelectedIndex() <= 16 Then
                 .DeviceConfigurationData.RPMPulsesPerRev = Convert.ToUInt16(cboPulsesPerRev.SelectedIndex())
             ElseIf cboPulsesPerRev.SelectedIndex() = 0 Then
-                .DeviceConfigurationData.RPMPulsesPerRev = Convert.ToUInt16(127)
+                .DeviceConfigurationData.RPMPulsesPerRev = 127
             End If
 
 
@@ -300,15 +300,15 @@ Partial Public Class UCWidebandEthanolBoost
         Dim xPrevious As Single
         Dim DeltaA As Single
         Dim DeltaB As Single
-        Dim index As Single
-        Dim result As Single = -1
-        Dim previousIndex As Single
+        Dim index As Integer
+        Dim result As Integer = -1
+        Dim previousIndex As Integer
 
         For index = 0 To TCSeries.XValues.Count - 1
             ' On the first pass previousIndex is 0, so point 0 is compared with itself and an
             ' exact hit on the first X returns 0.
-            xPrevious = CSng(TCSeries.XValues(CInt(previousIndex)))
-            x = CSng(TCSeries.XValues(CInt(index)))
+            xPrevious = CSng(TCSeries.XValues(previousIndex))
+            x = CSng(TCSeries.XValues(index))
             If dXValue >= xPrevious And dXValue <= x Or dXValue <= xPrevious And dXValue >= x Then
                 DeltaA = CSng(Math.Abs(dXValue - xPrevious))
                 DeltaB = CSng(Math.Abs(x - dXValue))
@@ -322,7 +322,7 @@ Partial Public Class UCWidebandEthanolBoost
             previousIndex = index
         Next
 
-        Return CInt(result)
+        Return result
     End Function
 
     '======================================================================================
@@ -357,8 +357,8 @@ Partial Public Class UCWidebandEthanolBoost
         Dim dYLowDistance As Double
         Dim dYHighDistance As Double
         Dim dXValue As Single
-        Dim DragPointUpperIndex As Single
-        Dim DragPointLowerIndex As Single
+        Dim DragPointUpperIndex As Integer
+        Dim DragPointLowerIndex As Integer
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
             ' dont process on any other mouse button

@@ -54,7 +54,7 @@ Partial Public Class UCWidebandEthanolBoost
         ArcScaleComponent1.EndAngle = 70.0!
         ' A MaxPressure of zero keeps the scale's existing maximum instead of setting a zero-width
         ' range.
-        If MaxPressure <> 0 Then ArcScaleComponent1.MaxValue = CType(MaxPressure, Single)
+        If MaxPressure <> 0 Then ArcScaleComponent1.MaxValue = MaxPressure
 
         ' The white gauge takes the black gauge's top so the two faces line up vertically.
         gaugeWhite.Top = gaugeBlack.Top
@@ -75,7 +75,7 @@ Partial Public Class UCWidebandEthanolBoost
         ArcScaleNeedleComponent2.Shader = New DevExpress.XtraGauges.Core.Drawing.OpacityShader("Opacity[0]")
         ArcScaleComponent3.StartAngle = -250.0!
         ArcScaleComponent3.EndAngle = 70.0!
-        If MaxPressure <> 0 Then ArcScaleComponent3.MaxValue = CType(MaxPressure, Single)
+        If MaxPressure <> 0 Then ArcScaleComponent3.MaxValue = MaxPressure
         ' This runs after both the black and white faces are configured.
         PiSetGaugeColor()
 
@@ -145,7 +145,7 @@ Partial Public Class UCWidebandEthanolBoost
         ArcScaleNeedleComponent4.Shader = New DevExpress.XtraGauges.Core.Drawing.StyleShader("Colors[Style1:Red;Style2:White]")
         ArcScaleComponent7.StartAngle = -250.0!
         ArcScaleComponent7.EndAngle = 70.0!
-        If MaxPressure <> 0 Then ArcScaleComponent7.MaxValue = CType(MaxPressure, Single)
+        If MaxPressure <> 0 Then ArcScaleComponent7.MaxValue = MaxPressure
 
 
     End Sub
