@@ -182,8 +182,7 @@ Partial Public Class UCWidebandEthanolBoost
         End Select
 
         If (m_PointIndex <> -1) Then
-            Dim Index As Integer = m_PointIndex
-            Dim pt As Point = New Point(GenericLineSeries.CalcXPos(Index), GenericLineSeries.CalcYPos(Index))
+            Dim pt As Point = New Point(GenericLineSeries.CalcXPos(m_PointIndex), GenericLineSeries.CalcYPos(m_PointIndex))
             ' The ring extends 8 px beyond the pointer on each side. With HorizSize 4 it starts 12
             ' px left of the point and is 24 px wide.
             Dim rCenter As Rectangle = New Rectangle(pt.X - GenericLineSeries.Pointer.HorizSize - 8, pt.Y - GenericLineSeries.Pointer.VertSize - 8, (GenericLineSeries.Pointer.HorizSize + 8) * 2, (GenericLineSeries.Pointer.VertSize + 8) * 2)
